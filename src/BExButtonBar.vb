@@ -104,7 +104,7 @@ Friend Class BExButtonBar
 		For cnt = 0 To gcMaxButtons - 1
 			' Every button is reset to the normal face first, so only buttons whose tag equals iID
 			' stay highlighted.
-			cmdButton.Item(cnt).BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+			cmdButton.Item(cnt).BackColor = System.Drawing.SystemColors.Control
 			If CStr(cmdButton.Item(cnt).Tag) = iID Then
 				cmdButton.Item(cnt).BackColor = System.Drawing.ColorTranslator.FromOle(&HE0E0E0)
 			End If

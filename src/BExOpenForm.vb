@@ -307,7 +307,7 @@ Partial Friend Class BExOpenForm
         pSelectedItem = New OpenedObject
     End Sub
 
-    Private Sub BExOpenForm_Paint(ByVal iEventSender As Object, ByVal iEventArgs As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+    Private Sub BExOpenForm_Paint(ByVal iEventSender As Object, ByVal iEventArgs As System.Windows.Forms.PaintEventArgs) Handles Me.Paint, picFooter.Paint
         ocxToolbar.Visible = True
     End Sub
 
@@ -423,10 +423,12 @@ Partial Friend Class BExOpenForm
         Else
         End If
 
+        ' Pixels, not twips: cmdOK stays at 40 in both cases, so Cancel stays beside it. Visible
+        ' reads False until the form is shown.
         If Not ctlSearchTxt.Visible Then
-            cmdCancel.Top = 200
+            cmdCancel.Top = 40
         Else
-            cmdCancel.Top = 600
+            cmdCancel.Top = 40
         End If
     End Sub
 
