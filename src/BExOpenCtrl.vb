@@ -1895,6 +1895,7 @@ Partial Friend Class BExOpenCtrl
         lparams.OBJTYPE = pObjectType
         lparams.OPEN_MODE = """"
         params.Add(lparams)
+        CommunicationFactory.RZX2.OpenObjectsGet(lrc, lProperties, fvTree, lEXPPar, lObjectFilter, params)
 
         RaiseEvent Wait(False)
         interruptedByServer = False
@@ -1902,7 +1903,6 @@ Partial Friend Class BExOpenCtrl
         ' cancelled.
         pFavoritesLoaded = False
         Dim ff As New FavoritesTreeForm
-        ' fvTree is empty here, so the dialog receives no prefetched nodes.
         ff.Init(fvTree)
         ff.ShowDialog()
         Select Case ff.OKCode
@@ -1915,82 +1915,128 @@ Partial Friend Class BExOpenCtrl
                 favoriteRoleIDConcat = ff.SelectedNodeUID
                 params = Nothing         'release
                 lObjectFilter = Nothing
-                interruptedByServer = True
-
-                RaiseEvent Wait(True)
-                Application.DoEvents()
-
-                Dim favoriteURL As String
-                If pObjectType = "QU" Then
-                    ' The query URL sends the node's AttribKey as INFOCUBE and its technical
-                    ' name as QUERY.
-                    favoriteURL = GetQueryURL(pSelectedNode.Items.Item("Techname").Text, pSelectedNode.Items.Item("AttribKey").Text)
-                ElseIf pObjectType = "IL" _
-                        Or pObjectType = "HT" Then
-                    favoriteURL = GetTemplateURL(pSelectedNode.Items.Item("Techname").Text)
-                ElseIf pObjectType = "CR" Then
-                    Dim lNodeProperty As RZX2_IPAR_NODE_PROPERTIES
-                    lNodeProperty = New RZX2_IPAR_NODE_PROPERTIES
-                    ' CR objects get their URL from a MODE "C" server call instead of building
-                    ' it locally.
-                    lNodeProperty.MODE = "C"
-                    lNodeProperty.SAP_GUID = pSelectedNode.Items.Item("Techname").Text
-                    lNodeProperties.Add(lNodeProperty)
-                    CommunicationFactory.RZX2.NodeManipulation(lrc, lNodeProperties, lEparNodeProperties, lPastedObjects)
-                    If lrc <> 0 Then
-                        HandleSubRc(lrc, BExTextPool.R3Text("ID_OS30_ERR_CREATE_FAVO", "Create Favorite not successful"), True)
-                        interruptedByServer = False
-                        RaiseEvent Wait(False)
-                        Exit Sub
-                    End If
-
-                    Dim lEparNodeProperty As RZX2_EPAR_NODE_PROPERTIES
-                    ' If several rows come back, the URL of the last one is kept.
-                    For Each lEparNodeProperty In lEparNodeProperties
-                        favoriteURL = lEparNodeProperty.URL
-                    Next
-                End If
-
-                CommunicationFactory.RZX2.NodeManipulation(lrc, lNodeProperties, lEparNodeProperties, lPastedObjects)
-                If lrc <> 0 Then
-                    HandleSubRc(lrc, BExTextPool.R3Text("ID_OS30_ERR_CREATE_FAVO", "Create Favorite not successful"), True)
-                    interruptedByServer = False
-                    Exit Sub
-                End If
-
-                Dim lNodeProperty2 As RZX2_IPAR_NODE_PROPERTIES
-
-                lNodeProperty2 = New RZX2_IPAR_NODE_PROPERTIES
-                lNodeProperties.Add(lNodeProperty2)
-                lNodeProperty2.MODE = "S"
-                ' The UID of the favorite folder chosen in the dialog is split the same way:
-                ' the first 30 characters become ROLE and characters 31 to 40 become NODE.
-                lNodeProperty2.ROLE = Strings.Left(favoriteRoleIDConcat, 30)
-                lNodeProperty2.NODE = Mid(favoriteRoleIDConcat, 31, 10)
-                lNodeProperty2.URL = favoriteURL
-                ' QU objects are identified by UID, and all other types by technical name.
-                If pObjectType = "QU" Then
-                    lNodeProperty2.SAP_GUID = pSelectedNode.Items.Item("UID").Text
-                Else
-                    lNodeProperty2.SAP_GUID = pSelectedNode.Items.Item("Techname").Text
-                End If
-                lNodeProperty2.TEXT = pSelectedNode.Items.Item("Text").Text
-                lNodeProperty2.OBJTYPE = pSelectedNode.ObjType.ToString()
-
-                CommunicationFactory.RZX2.NodeManipulation(lrc, lNodeProperties, lEparNodeProperties, lPastedObjects)
-                If lrc <> 0 Then
-                    HandleSubRc(lrc, BExTextPool.R3Text("ID_OS30_ERR_CREATE_FAVO", "Create Favorite not successful"), True)
-                    interruptedByServer = False
-                    RaiseEvent Wait(False)
-                Else
-                    RaiseEvent Wait(False)
-                    interruptedByServer = False
-                    ff.Close()
-                End If
-
+                If StoreSelectedNode(favoriteRoleIDConcat) Then ff.Close()
         End Select
 
     End Sub
+
+    Public Sub CreateNewRoleItem()
+        Dim params As New RSZW_IPAR_OOBJGETTable
+        Dim lObjectFilter As New RSZW_FILTERTable
+        Dim lProperties As New RSZW_PROPERTIESTable
+        Dim lEXPPar As New RSZW_EPAR_OOBJGETTable
+        Dim lRoleNodes As New RSZW_TREENODESTable
+        Dim lrc As Integer
+        Dim lparams As New RSZW_IPAR_OOBJGET
+
+        lparams.OBJVIEW = "04"
+        lparams.OBJTYPE = pObjectType
+        If pOpenMode And Not pShowChangeableOnly Then
+            lparams.OPEN_MODE = "X"
+        Else
+            lparams.OPEN_MODE = ""
+        End If
+        params.Add(lparams)
+        CommunicationFactory.RZX2.OpenObjectsGet(lrc, lProperties, lRoleNodes, lEXPPar, lObjectFilter, params)
+        If lrc <> 0 Then
+            HandleSubRc(lrc, BExTextPool.R3Text("ID_OS30_ERR_INT", "OpenObjectsGet (Display Roles) not successful"), True)
+            Exit Sub
+        End If
+
+        Dim rf As New RolesTreeForm
+        rf.ObjectType = pObjectType
+        rf.OpenMode = pOpenMode
+        rf.ShowChangeableOnly = pShowChangeableOnly
+        rf.Init(lRoleNodes)
+        rf.ShowDialog()
+        ' The roles view is reloaded the next time it is shown, so it holds the new entry.
+        If rf.OKCode = 0 AndAlso StoreSelectedNode(rf.SelectedNodeUID) Then pRolesLoaded = False
+        rf.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Stores the selected object under the role or favorites node favoriteRoleIDConcat; True on
+    ''' success. Shared by Add to Favorites and Add to Role.
+    ''' </summary>
+    Private Function StoreSelectedNode(ByVal favoriteRoleIDConcat As String) As Boolean
+        Dim lrc As Integer
+        Dim lNodeProperties As New RZX2_IPAR_NODE_PROPERTIESTable
+        Dim lEparNodeProperties As New RZX2_EPAR_NODE_PROPERTIESTable
+        Dim lPastedObjects As New RSZW_TREENODESTable
+        interruptedByServer = True
+
+        RaiseEvent Wait(True)
+        Application.DoEvents()
+
+        Dim favoriteURL As String
+        If pObjectType = "QU" Then
+            ' The query URL sends the node's AttribKey as INFOCUBE and its technical
+            ' name as QUERY.
+            favoriteURL = GetQueryURL(pSelectedNode.Items.Item("Techname").Text, pSelectedNode.Items.Item("AttribKey").Text)
+        ElseIf pObjectType = "IL" _
+                Or pObjectType = "HT" Then
+            favoriteURL = GetTemplateURL(pSelectedNode.Items.Item("Techname").Text)
+        ElseIf pObjectType = "CR" Then
+            Dim lNodeProperty As RZX2_IPAR_NODE_PROPERTIES
+            lNodeProperty = New RZX2_IPAR_NODE_PROPERTIES
+            ' CR objects get their URL from a MODE "C" server call instead of building
+            ' it locally.
+            lNodeProperty.MODE = "C"
+            lNodeProperty.SAP_GUID = pSelectedNode.Items.Item("Techname").Text
+            lNodeProperties.Add(lNodeProperty)
+            CommunicationFactory.RZX2.NodeManipulation(lrc, lNodeProperties, lEparNodeProperties, lPastedObjects)
+            If lrc <> 0 Then
+                HandleSubRc(lrc, BExTextPool.R3Text("ID_OS30_ERR_CREATE_FAVO", "Create Favorite not successful"), True)
+                interruptedByServer = False
+                RaiseEvent Wait(False)
+                Exit Function
+            End If
+
+            Dim lEparNodeProperty As RZX2_EPAR_NODE_PROPERTIES
+            ' If several rows come back, the URL of the last one is kept.
+            For Each lEparNodeProperty In lEparNodeProperties
+                favoriteURL = lEparNodeProperty.URL
+            Next
+        End If
+
+        CommunicationFactory.RZX2.NodeManipulation(lrc, lNodeProperties, lEparNodeProperties, lPastedObjects)
+        If lrc <> 0 Then
+            HandleSubRc(lrc, BExTextPool.R3Text("ID_OS30_ERR_CREATE_FAVO", "Create Favorite not successful"), True)
+            interruptedByServer = False
+            Exit Function
+        End If
+
+        Dim lNodeProperty2 As RZX2_IPAR_NODE_PROPERTIES
+
+        lNodeProperty2 = New RZX2_IPAR_NODE_PROPERTIES
+        lNodeProperties.Add(lNodeProperty2)
+        lNodeProperty2.MODE = "S"
+        ' The UID of the favorite folder chosen in the dialog is split the same way:
+        ' the first 30 characters become ROLE and characters 31 to 40 become NODE.
+        lNodeProperty2.ROLE = Strings.Left(favoriteRoleIDConcat, 30)
+        lNodeProperty2.NODE = Mid(favoriteRoleIDConcat, 31, 10)
+        lNodeProperty2.URL = favoriteURL
+        ' QU objects are identified by UID, and all other types by technical name.
+        If pObjectType = "QU" Then
+            lNodeProperty2.SAP_GUID = pSelectedNode.Items.Item("UID").Text
+        Else
+            lNodeProperty2.SAP_GUID = pSelectedNode.Items.Item("Techname").Text
+        End If
+        lNodeProperty2.TEXT = pSelectedNode.Items.Item("Text").Text
+        lNodeProperty2.OBJTYPE = pSelectedNode.ObjType.ToString()
+
+        CommunicationFactory.RZX2.NodeManipulation(lrc, lNodeProperties, lEparNodeProperties, lPastedObjects)
+        If lrc <> 0 Then
+            HandleSubRc(lrc, BExTextPool.R3Text("ID_OS30_ERR_CREATE_FAVO", "Create Favorite not successful"), True)
+            interruptedByServer = False
+            RaiseEvent Wait(False)
+        Else
+            RaiseEvent Wait(False)
+            interruptedByServer = False
+            StoreSelectedNode = True
+        End If
+
+    End Function
 
     Public Sub TreeItemSelected(ByRef eSelected As Boolean)
         If pSelectedNode Is Nothing Then

@@ -103,6 +103,7 @@ Partial Friend Class BExOpenForm
     Public WriteOnly Property ShowChangeableOnly() As Boolean
         Set(ByVal xiNewState As Boolean)
             pShowChangeableOnly = xiNewState
+            ocxOpenCtrl.ShowChangeableOnly = xiNewState
         End Set
     End Property
 
@@ -665,7 +666,7 @@ Partial Friend Class BExOpenForm
 
                 If technameSelected Then  'switch button separately
                     TBB_SHOW_TECHNAME.Pushed = True
-                    ocxOpenCtrl.SwitchTechname(False)
+                    ocxOpenCtrl.SwitchTechname(True)
                 End If
 
                 InitSelectedItem()
@@ -698,6 +699,9 @@ Partial Friend Class BExOpenForm
 
         ElseIf iEventArgs.Button Is TBB_NEW_FAVORITE Then
             ocxOpenCtrl.CreateNewFavorite()
+
+        ElseIf iEventArgs.Button Is TBB_NEW_ROLE_ITEM Then
+            ocxOpenCtrl.CreateNewRoleItem()
 
         End If
     End Sub

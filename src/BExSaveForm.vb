@@ -367,7 +367,9 @@ Friend Class BExSaveForm
         pOKCode = 2
 		
 		' Until Load runs pSavedObject is Nothing, which is why the tree click handler checks it.
+		' The first folder that init selected is therefore handed over again here.
 		pSavedObject = New SavedObject
+		ocxOpenCtrl.SelectFirstNode()
         ctlTechname.RestrictionMode = BExControls.IBExBCRestriction.BExBCRestrictionMode.DoNotAllowLowerCase
 
         ctlTechname.RegKeyAppKey = "OSxxx"
@@ -572,6 +574,8 @@ Friend Class BExSaveForm
 
         If iEventArgs.Button Is TBB_SHOW_TECHNAME Then
 			SwitchTechname(iEventArgs.Button.Pushed)
+        ElseIf iEventArgs.Button Is TBB_SHOW_PROPERTIES Then
+            ocxOpenCtrl.ShowProperties(iEventArgs.Button.Pushed)
         ElseIf iEventArgs.Button Is cmdSearch Then
             ocxOpenCtrl.PerformSearch(lSearchResult, pShowTechnames)
             If lSearchResult Then

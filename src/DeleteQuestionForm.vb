@@ -25,17 +25,17 @@ Friend Class DeleteQuestionForm : Inherits System.Windows.Forms.Form
     End Property
 
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
-        ' Hide is used instead of Close, so a modal ShowDialog ends while the form and its radio
-        ' buttons stay readable.
+        ' DialogResult hides the form instead of closing it, so a modal ShowDialog ends while the
+        ' form and its radio buttons stay readable; unlike Hide, it re-enables the owner under Mono.
         pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         ' Lets pending window messages run before the handler returns.
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
         pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         System.Windows.Forms.Application.DoEvents()
     End Sub
 

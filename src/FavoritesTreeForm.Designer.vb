@@ -85,6 +85,8 @@ Partial Class FavoritesTreeForm
 		'
 		'ocxToolBar
 		'
+		Me.FavoritesTree.Location = New System.Drawing.Point(8, 32)
+		Me.FavoritesTree.Size = New System.Drawing.Size(253, 222)
 		Me.ocxToolBar.Buttons.AddRange(New System.Windows.Forms.ToolBarButton() {Me.TBB_CREATE_FOLDER, Me.TBB_DELETE_FOLDER, Me.TBB_SEP2, Me.TBB_SHOW_TECHNAME, Me.TBB_SHOW_PROPERTIES})
 		Me.ocxToolBar.DropDownArrows = True
 		Me.ocxToolBar.Name = "ocxToolBar"

@@ -86,7 +86,7 @@ Friend Class FavoritesTreeForm
         pOKCode = 1
 
 		' hide the dialog
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 
 		' let windows do events
         System.Windows.Forms.Application.DoEvents()
@@ -101,7 +101,7 @@ Friend Class FavoritesTreeForm
         pOKCode = 0
 
 		' hide the dialog
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
 		' let windows do events
         System.Windows.Forms.Application.DoEvents()
@@ -226,6 +226,10 @@ Friend Class FavoritesTreeForm
                 Me.FavoritesTree_SelChange(lChildNode, 0)
             End If
         End If
+    End Sub
+
+    Private Sub FavoritesTree_SelChanged(ByVal iSender As Object, ByVal iArgs As IBExTreeItemEventArgs) Handles FavoritesTree.SelChange
+        FavoritesTree_SelChange(iArgs.Node, iArgs.ItemIndex)
     End Sub
 
     Private Sub FavoritesTree_SelChange(ByVal iNode As IBExTreeNode, ByVal index As Integer)

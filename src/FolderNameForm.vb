@@ -34,7 +34,7 @@ Friend Class FolderNameForm
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
 		pOKCode = 1
 		' Hiding rather than closing keeps the form and its fields readable after it is dismissed.
-		Me.Hide()
+		Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 		System.Windows.Forms.Application.DoEvents()
 		
 	End Sub
@@ -55,7 +55,7 @@ Friend Class FolderNameForm
 			Exit Sub
 		Else
 			pOKCode = 0
-			Me.Hide()
+			Me.DialogResult = System.Windows.Forms.DialogResult.OK
 			System.Windows.Forms.Application.DoEvents()
 		End If
 	End Sub

@@ -21,6 +21,7 @@ Friend Class RolesTreeForm
 		MyBase.New()
 		'This call is required by the Windows Form Designer.
         InitializeComponent()
+        InitTree()
     End Sub
 
     Private Sub InitTree()
@@ -103,7 +104,7 @@ Friend Class RolesTreeForm
         Call Wait(False)
         pOKCode = 0
 
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
@@ -113,7 +114,7 @@ Friend Class RolesTreeForm
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
         pOKCode = 1
 
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
@@ -127,6 +128,10 @@ Friend Class RolesTreeForm
     ''' Fetches the children of the node with key iNodeKey from the server and appends them to the
     ''' tree.
     ''' </summary>
+    Private Sub RolesTree_ExpandNoChildrenEvent(ByVal iSender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles RolesTree.ExpandNoChildren
+        RolesTree_ExpandNoChildren(iArgs.Node.Key)
+    End Sub
+
     Private Sub RolesTree_ExpandNoChildren(ByVal iNodeKey As String)
         Dim lErrCode As Integer
         Dim mPLIST As New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGETTable
@@ -165,9 +170,9 @@ Friend Class RolesTreeForm
 
         com.sap.bi.et.Communication.CommunicationFactory.RZX2.OpenObjectsGet(lErrCode, mProperties, mTreeNodes, lPList, MFilter, mPLIST)
 
-        'remove header
+        'remove header: the expanded node, which the server sends first
         If mTreeNodes.Count > 0 Then
-            mTreeNodes.RemoveAt(1)
+            mTreeNodes.RemoveAt(0)
         End If
 
         Call FillTree(mTreeNodes)
@@ -251,6 +256,10 @@ Friend Class RolesTreeForm
     ''' When the passed object's type name is SAPTableTree rather than a node, fall back to
     ''' NodesI(1) and select it.
     ''' </summary>
+    Private Sub RolesTree_SelChanged(ByVal iSender As Object, ByVal iArgs As IBExTreeItemEventArgs) Handles RolesTree.SelChange
+        RolesTree_SelChange(iArgs.Node, iArgs.ItemIndex)
+    End Sub
+
     Private Sub RolesTree_SelChange(ByVal iNode As com.sap.bi.et.common.BExTree.IBExTreeNode, ByVal index As Integer)
         If TypeName(iNode) = "SAPTableTree" Then
             Me.RolesTree.NodesI(1).Selected = True

@@ -561,7 +561,6 @@ Namespace com.sap.bi.et.common.BExTree
             Dim lNode As IBExTreeNode = NodeOf(e.Node)
             If lNode Is Nothing Then Exit Sub
             If e.Button = MouseButtons.Right Then
-                TreeView.SelectedNode = e.Node
                 RaiseEvent ContextMenuNode(Me, New IBExTreeNodeEventArgs(lNode, PointToClient(TreeView.PointToScreen(e.Location))))
             ElseIf e.Button = MouseButtons.Left Then
                 RaiseEvent NodeClick(Me, New IBExTreeNodeEventArgs(lNode, e.Location))
