@@ -50,7 +50,7 @@ Namespace com.sap.bi.et.common.BExControls
         ''' <summary>Loads the list saved under RegKeyAppKey and RegKeyValueKey into the items.</summary>
         Public Sub HistoryInit()
             Items.Clear()
-            Dim lSaved As String = GetSetting(RegKeyAppKey, RegKeyValueKey, cSettingKey, "")
+            Dim lSaved As String = If(RegKeyAppKey = "", "", GetSetting(RegKeyAppKey, RegKeyValueKey, cSettingKey, ""))
             If lSaved <> "" Then Items.AddRange(lSaved.Split(ControlChars.Lf))
         End Sub
 
@@ -64,7 +64,7 @@ Namespace com.sap.bi.et.common.BExControls
             Next
             Items.Clear()
             Items.AddRange(lList.ToArray())
-            SaveSetting(RegKeyAppKey, RegKeyValueKey, cSettingKey, String.Join(ControlChars.Lf, lList))
+            If RegKeyAppKey <> "" Then SaveSetting(RegKeyAppKey, RegKeyValueKey, cSettingKey, String.Join(ControlChars.Lf, lList))
             Text = lText
         End Sub
 
