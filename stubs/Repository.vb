@@ -480,8 +480,8 @@ Namespace com.sap.bi.et.Communication.RZX2
 
         Public Function ObjectSaveCheck(ByVal iRow As RSZW_IPAR_OBJSAVECHK) As Integer
             Dim lByText As Boolean = iRow.OBJTYPE = "CR" Or iRow.OBJTYPE = "WB" Or iRow.OBJTYPE = "MA"
-            If iRow.IS_NEW = "X" AndAlso pObjects.Exists(Function(o) o.Type = iRow.OBJTYPE And If(lByText, o.Text = iRow.OBJTEXT, o.Techname = iRow.OBJID)) Then Return 20
             If FindFolder(Strings.Left(iRow.FOLDERID, 30), Mid(iRow.FOLDERID, 31, 10)) Is Nothing Then Return 8
+            If iRow.IS_NEW = "X" AndAlso pObjects.Exists(Function(o) o.Type = iRow.OBJTYPE And If(lByText, o.Text = iRow.OBJTEXT, o.Techname = iRow.OBJID)) Then Return 20
             Return 0
         End Function
 #End Region

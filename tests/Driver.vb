@@ -80,9 +80,10 @@ Friend Module Driver
     Public Function Answer(ByVal iButton As String, Optional ByVal iSeen As List(Of String) = Nothing) As Func(Of Boolean)
         Return Function()
                    Dim lBox As Form = MessageBoxShown()
-                   If lBox Is Nothing Then Return False
+                   Dim lButton As Button = If(lBox Is Nothing, Nothing, lBox.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = iButton))
+                   If lButton Is Nothing Then Return False
                    If iSeen IsNot Nothing Then iSeen.Add(CStr(lBox.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(lBox)))
-                   lBox.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = iButton).PerformClick()
+                   lButton.PerformClick()
                    Return True
                End Function
     End Function
