@@ -18,6 +18,7 @@ Friend Module Driver
         Dim lNext As Integer = 0
         Dim lDeadline As Date = Now.AddSeconds(20)
         Dim lTimers As New List(Of Timer)
+        Dim lForms As New List(Of Form)
         ' A timer does not tick while its own tick waits in a modal window, so each step gets a
         ' new timer and the one before it stops.
         Dim lSchedule As Func(Of Timer) = Nothing
@@ -25,6 +26,7 @@ Friend Module Driver
                         Dim lTimer As New Timer With {.Interval = 150}
                         lTimers.Add(lTimer)
                         AddHandler lTimer.Tick, Sub()
+                                                    lForms.AddRange(Application.OpenForms.Cast(Of Form).Except(lForms).ToList())
                                                     If Now > lDeadline Then
                                                         Unwind()
                                                     ElseIf lNext < iSteps.Length Then
@@ -47,6 +49,9 @@ Friend Module Driver
             iRun()
         Finally
             lTimers.ForEach(Sub(t) t.Dispose())
+            ' Disposed here, newest first: under Mono a form left to the finalizer may lay out its
+            ' owner after the owner's font is gone, which ends the process.
+            lForms.AsEnumerable().Reverse().ToList().ForEach(Sub(f) f.Dispose())
         End Try
         Assert.True(lNext = iSteps.Length And Now <= lDeadline, "window step " & (lNext + 1) & " of " & iSteps.Length & " was not reached in time")
     End Sub

@@ -144,7 +144,7 @@ Public Class OpenDialogTests
               lOpenSearch, lSearch(Sub(s)
                                        s.chkDescription.Checked = False
                                        s.edtNameDesc.Text = "zsd_q"
-                                   End Sub), lCollect,
+                                   End Sub), lCollect, OnOpen(Sub(f) lResults.Add(Labels(Tree(f, 1)))),
               lOpenSearch, lSearch(Sub(s)
                                        s.chkName.Checked = False
                                        s.chkDescription.Checked = True
@@ -171,11 +171,12 @@ Public Class OpenDialogTests
                                    End Sub), lCollect,
               Cancel)
         Assert.Equal(New String() {"Sales by Region", "Monthly Sales"}, lResults(0))
-        Assert.Equal(New String() {"Balance Sheet"}, lResults(1))
+        Assert.Equal(New String() {"ZSD_Q_REGION (Sales by Region)", "ZSD_Q_MONTH (Monthly Sales)"}, lResults(1))
         Assert.Equal(New String() {"Balance Sheet"}, lResults(2))
-        Assert.Equal(New String() {"No entry found"}, lResults(3))
-        Assert.Equal(New String() {"Open Items"}, lResults(4))
-        Assert.Equal(New String() {"Balance Sheet"}, lResults(5))
+        Assert.Equal(New String() {"Balance Sheet"}, lResults(3))
+        Assert.Equal(New String() {"No entry found"}, lResults(4))
+        Assert.Equal(New String() {"Open Items"}, lResults(5))
+        Assert.Equal(New String() {"Balance Sheet"}, lResults(6))
     End Sub
 
     <Fact>
@@ -273,14 +274,14 @@ Public Class OpenDialogTests
                              Tool(d.TBB_CREATE_FOLDER)
                          End Sub), lName("Closing"),
               lFavorites(Sub(d)
-                             ClickNode(d.FavoritesTree, Node(d.FavoritesTree, "Closing"))
+                             ClickNode(d.FavoritesTree, Node(d.FavoritesTree, "My Sales"))
                              d.cmdOK.PerformClick()
                          End Sub),
               OnOpen(Sub(f)
                          View(f.ocxOpenCtrl, "F")
                          Dim lEntry As IBExTreeNode = Node(Tree(f, 3), "Balance Sheet")
-                         Assert.Equal("Closing", lEntry.Parent.Items("Text").Text)
-                         Assert.Equal("My Sales", lEntry.Parent.Parent.Items("Text").Text)
+                         Assert.Equal("My Sales", lEntry.Parent.Items("Text").Text)
+                         Assert.Equal("My Sales", Node(Tree(f, 3), "Closing").Parent.Items("Text").Text)
                          Assert.Null(Node(Tree(f, 3), "Scratch"))
                          f.cmdCancel.PerformClick()
                      End Sub))

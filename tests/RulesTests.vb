@@ -15,28 +15,30 @@ Public Class RulesTests
 
     <Fact>
     Public Sub ShownNodesFollowTheServerFlagsAndDropChildrenWithoutParent()
-        Dim lCtrl As New BExOpenCtrl
-        lCtrl.ShowFoundNodes(Table(Row("A", "", "1", "1"), Row("B", "A", "X"), Row("C", "0000000000", "Y"), Row("D", "MISSING", "X")), 0)
-        Dim lTree As xBExTableTree = lCtrl.ocxTreeAr(0)
-        Assert.Equal({"A", "B", "C"}, Texts(lTree))
-        Assert.Equal({True, True, False}, {lTree.NodesK("A").IsFolder, lTree.NodesK("B").IsFolder, lTree.NodesK("C").IsFolder})
-        Assert.True(lTree.NodesK("A").ForceExpander)
-        Assert.Equal("A", lTree.NodesK("B").Parent.Key)
-        Assert.Null(lTree.NodesK("C").Parent)
+        Using lCtrl As New BExOpenCtrl
+            lCtrl.ShowFoundNodes(Table(Row("A", "", "1", "1"), Row("B", "A", "X"), Row("C", "0000000000", "Y"), Row("D", "MISSING", "X")), 0)
+            Dim lTree As xBExTableTree = lCtrl.ocxTreeAr(0)
+            Assert.Equal({"A", "B", "C"}, Texts(lTree))
+            Assert.Equal({True, True, False}, {lTree.NodesK("A").IsFolder, lTree.NodesK("B").IsFolder, lTree.NodesK("C").IsFolder})
+            Assert.True(lTree.NodesK("A").ForceExpander)
+            Assert.Equal("A", lTree.NodesK("B").Parent.Key)
+            Assert.Null(lTree.NodesK("C").Parent)
+        End Using
     End Sub
 
     <Fact>
     Public Sub AnEmptyAnswerShowsAPlaceholderThatCannotBePicked()
-        Dim lCtrl As New BExOpenCtrl
-        lCtrl.Mode = True
-        lCtrl.ShowFoundNodes(New RSZW_TREENODESTable, 0)
-        Dim lTree As xBExTableTree = lCtrl.ocxTreeAr(0)
-        Assert.Equal({"No entry found"}, Texts(lTree))
-        Assert.Equal("DM", lTree.NodesI(1).ObjType)
-        ClickNode(lTree, lTree.NodesI(1))
-        Dim lSelected As Boolean = True
-        lCtrl.TreeItemSelected(lSelected)
-        Assert.False(lSelected)
+        Using lCtrl As New BExOpenCtrl
+            lCtrl.Mode = True
+            lCtrl.ShowFoundNodes(New RSZW_TREENODESTable, 0)
+            Dim lTree As xBExTableTree = lCtrl.ocxTreeAr(0)
+            Assert.Equal({"No entry found"}, Texts(lTree))
+            Assert.Equal("DM", lTree.NodesI(1).ObjType)
+            ClickNode(lTree, lTree.NodesI(1))
+            Dim lSelected As Boolean = True
+            lCtrl.TreeItemSelected(lSelected)
+            Assert.False(lSelected)
+        End Using
     End Sub
 
     <Fact>
@@ -54,11 +56,12 @@ Public Class RulesTests
 
     <Fact>
     Public Sub TheRolesPickerTakesOnlyFoldersWhoseParentIsThere()
-        Dim lForm As New RolesTreeForm
-        Dim lKey As String = "ZROLE".PadRight(30) & "0000000001"
-        lForm.Init(Table(Row(lKey, "", "X"), Row("F2", lKey, "1"), Row("E3", lKey, ""), Row("F4", "MISSING", "X")))
-        Assert.Equal({lKey, "F2"}, Texts(lForm.RolesTree))
-        Assert.Equal(lKey, lForm.SelectedNodeUID)
+        Using lForm As New RolesTreeForm
+            Dim lKey As String = "ZROLE".PadRight(30) & "0000000001"
+            lForm.Init(Table(Row(lKey, "", "X"), Row("F2", lKey, "1"), Row("E3", lKey, ""), Row("F4", "MISSING", "X")))
+            Assert.Equal({lKey, "F2"}, Texts(lForm.RolesTree))
+            Assert.Equal(lKey, lForm.SelectedNodeUID)
+        End Using
     End Sub
 
 End Class

@@ -94,12 +94,19 @@ Public Class SaveDialogTests
                          ClickNode(Tree(f), Node(Tree(f), "Drafts"))
                          Tool(f.TBB_DELETE_FOLDER)
                      End Sub), Answer("Yes", lSeen),
-              OnSave(Sub(f) Assert.Null(Node(Tree(f), "Drafts"))), Cancel)
+              OnSave(Sub(f)
+                         Assert.Null(Node(Tree(f), "Drafts"))
+                         View(f.ocxOpenCtrl, "R")
+                         ClickNode(Tree(f), Node(Tree(f), "Controller"))
+                         Tool(f.TBB_DELETE_FOLDER)
+                     End Sub), Answer("Yes", lSeen), Answer("OK", lSeen),
+              OnSave(Sub(f) Assert.NotNull(Node(Tree(f), "Controller"))), Cancel)
         Drive(AddressOf lDialog.Run, OnSave(Sub(f)
                                                  Assert.Null(Node(Tree(f), "Drafts"))
                                                  Assert.NotNull(Node(Tree(f), "My Sales"))
                                              End Sub), Cancel)
-        Assert.Equal({"The root node cannot be deleted", "Enter a folder name", "Do you really want to delete the folder/role ?"}, lSeen)
+        Assert.Equal({"The root node cannot be deleted", "Enter a folder name", "Do you really want to delete the folder/role ?",
+                      "Do you really want to delete the folder/role ?", "Delete Folder not successful (return code 4)"}, lSeen)
     End Sub
 
     <Fact>
@@ -112,6 +119,29 @@ Public Class SaveDialogTests
                                                  Assert.Equal("ZFI_Q_OPEN_ITEMS", f.ctlTechname.Text)
                                                  Assert.False(f.TBB_CREATE_FOLDER.Enabled)
                                              End Sub), Cancel)
+    End Sub
+
+    <Fact>
+    Public Sub ThePropertiesToggleShowsAndHidesTheSelectedNodesProperties()
+        Dim lDialog As BExSaveDialog = NewDialog("QU")
+        Dim lProperties As New List(Of String)
+        Drive(AddressOf lDialog.Run,
+              OnSave(Sub(f)
+                         ClickNode(Tree(f), Node(Tree(f), "Open Items"))
+                         Tool(f.TBB_SHOW_PROPERTIES)
+                     End Sub),
+              Function()
+                  Dim f As BExSaveForm = Shown(Of BExSaveForm)()
+                  If f.ocxOpenCtrl.dtaPROPERTIES.Rows.Count = 0 Then Return False
+                  For Each lRow As System.Data.DataRow In f.ocxOpenCtrl.dtaPROPERTIES.Rows
+                      lProperties.Add(CStr(lRow(0)) & "=" & CStr(lRow(1)))
+                  Next
+                  Assert.True(f.ocxOpenCtrl.grdPROPERTIES.Visible)
+                  Tool(f.TBB_SHOW_PROPERTIES)
+                  Assert.False(f.ocxOpenCtrl.grdPROPERTIES.Visible)
+                  Return True
+              End Function, Cancel)
+        Assert.Contains("Technical Name=ZFI_Q_OPEN_ITEMS", lProperties)
     End Sub
 
     <Fact>
