@@ -1880,9 +1880,6 @@ Partial Friend Class BExOpenCtrl
         Dim fvTree As New RSZW_TREENODESTable
         Dim listNodes As New RSZW_TREENODESTable
         Dim lrc As Integer
-        Dim lNodeProperties As New RZX2_IPAR_NODE_PROPERTIESTable
-        Dim lEparNodeProperties As New RZX2_EPAR_NODE_PROPERTIESTable
-        Dim lPastedObjects As New RSZW_TREENODESTable
 
         Dim lparams As RSZW_IPAR_OOBJGET
 
