@@ -134,6 +134,15 @@ Friend Module Driver
         Return iTree.Controls.OfType(Of TreeView).First().Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToList()
     End Function
 
+    ''' <summary>The rows of the properties grid as Name=Value, once the properties timer has filled it.</summary>
+    Public Function Properties(ByVal iCtrl As BExOpenCtrl) As List(Of String)
+        Dim lList As New List(Of String)
+        For Each lRow As System.Data.DataRow In iCtrl.dtaPROPERTIES.Rows
+            lList.Add(CStr(lRow(0)) & "=" & CStr(lRow(1)))
+        Next
+        Return lList
+    End Function
+
     ''' <summary>Clicks a node as the mouse does: the tree raises NodeClick and SelChange.</summary>
     Public Sub ClickNode(ByVal iTree As NBExTableTree, ByVal iNode As IBExTreeNode, Optional ByVal iButton As MouseButtons = MouseButtons.Left, Optional ByVal iClicks As Integer = 1)
         For lClick As Integer = 1 To iClicks

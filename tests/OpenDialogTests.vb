@@ -334,11 +334,8 @@ Public Class OpenDialogTests
                      End Sub),
               Function()
                   Dim f As BExOpenForm = Shown(Of BExOpenForm)()
-                  If f.ocxOpenCtrl.dtaPROPERTIES.Rows.Count = 0 Then Return False
-                  For Each lRow As System.Data.DataRow In f.ocxOpenCtrl.dtaPROPERTIES.Rows
-                      lProperties.Add(CStr(lRow(0)) & "=" & CStr(lRow(1)))
-                  Next
-                  Return True
+                  lProperties = Properties(f.ocxOpenCtrl)
+                  Return lProperties.Count > 0
               End Function, Cancel)
         Assert.Contains("Technical Name=ZFI_Q_BALANCE", lProperties)
         Assert.Contains("InfoCube=0FI_C02", lProperties)

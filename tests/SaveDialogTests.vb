@@ -132,10 +132,8 @@ Public Class SaveDialogTests
                      End Sub),
               Function()
                   Dim f As BExSaveForm = Shown(Of BExSaveForm)()
-                  If f.ocxOpenCtrl.dtaPROPERTIES.Rows.Count = 0 Then Return False
-                  For Each lRow As System.Data.DataRow In f.ocxOpenCtrl.dtaPROPERTIES.Rows
-                      lProperties.Add(CStr(lRow(0)) & "=" & CStr(lRow(1)))
-                  Next
+                  lProperties = Properties(f.ocxOpenCtrl)
+                  If lProperties.Count = 0 Then Return False
                   Assert.True(f.ocxOpenCtrl.grdPROPERTIES.Visible)
                   Tool(f.TBB_SHOW_PROPERTIES)
                   Assert.False(f.ocxOpenCtrl.grdPROPERTIES.Visible)
