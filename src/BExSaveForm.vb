@@ -399,13 +399,14 @@ Friend Class BExSaveForm
 		TBB_SHOW_TECHNAME.Pushed = pShowTechnames
 		
 		' With input disabled both fields are hidden. Save still needs a non-blank preset
-		' description to be enabled.
+		' description to be enabled. Heights are pixels; Save and Cancel keep their distance to
+		' the footer's bottom, so they move up with it.
 		If pDisableInput Then
 			lblTechname.Visible = False
 			ctlTechname.Visible = False
 			lblDescription.Visible = False
 			ctlDescription.Visible = False
-			picFooter.Height = 700
+			picFooter.Height = 47
 		End If
 		
 		' CR, WB and MA have no technical name field, so Save then depends only on the
@@ -413,7 +414,7 @@ Friend Class BExSaveForm
 		If pObjectType = "CR" Or pObjectType = "WB" Or pObjectType = "MA" Then
 			lblTechname.Visible = False
 			ctlTechname.Visible = False
-			picFooter.Height = 1200
+			picFooter.Height = 80
 		End If
 		
 		If pObjectType = "MA" Then

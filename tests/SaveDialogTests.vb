@@ -172,6 +172,10 @@ Public Class SaveDialogTests
                                                      End If
                                                      lShown.Add(f.ctlTechname.Visible)
                                                      lShown.Add(f.ctlDescription.Visible)
+                                                     For Each lButton As Button In {f.cmdSave, f.cmdCancel}
+                                                         Dim lBounds As Rectangle = f.RectangleToClient(f.picFooter.RectangleToScreen(lButton.Bounds))
+                                                         Assert.True(f.ClientRectangle.Contains(lBounds) And f.picFooter.ClientRectangle.Contains(lButton.Bounds), lButton.Text & " lies outside the form")
+                                                     Next
                                                  End Sub), Cancel)
         Next
         Assert.Equal({True, True, False, True, False, False}, lShown)
