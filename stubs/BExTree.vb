@@ -560,11 +560,13 @@ Namespace com.sap.bi.et.common.BExTree
         Private Sub OnNodeMouseClick(ByVal sender As Object, ByVal e As TreeNodeMouseClickEventArgs)
             Dim lNode As IBExTreeNode = NodeOf(e.Node)
             If lNode Is Nothing Then Exit Sub
+            If e.Button <> MouseButtons.Right And e.Button <> MouseButtons.Left Then Exit Sub
+            ' A right-click selects the node as a left click does, then asks for its menu.
+            TreeView.SelectedNode = e.Node
+            RaiseEvent NodeClick(Me, New IBExTreeNodeEventArgs(lNode, e.Location))
+            RaiseEvent SelChange(Me, New IBExTreeItemEventArgs(lNode, 0))
             If e.Button = MouseButtons.Right Then
                 RaiseEvent ContextMenuNode(Me, New IBExTreeNodeEventArgs(lNode, PointToClient(TreeView.PointToScreen(e.Location))))
-            ElseIf e.Button = MouseButtons.Left Then
-                RaiseEvent NodeClick(Me, New IBExTreeNodeEventArgs(lNode, e.Location))
-                RaiseEvent SelChange(Me, New IBExTreeItemEventArgs(lNode, 0))
             End If
         End Sub
 

@@ -195,7 +195,7 @@ Namespace com.sap.bi.et.Communication.RZX2
             Return lRow
         End Function
 
-        ''' <summary>Objects of the requested type; with OPEN_MODE other than "X" only changeable ones.</summary>
+        ''' <summary>Tree views: objects of the requested type; with OPEN_MODE other than "X" only changeable ones.</summary>
         Private Shared Function Lists(ByVal iObj As RepoObject, ByVal iRequest As RSZW_IPAR_OOBJGET) As Boolean
             Return iObj.Type = iRequest.OBJTYPE And (iRequest.OPEN_MODE = "X" Or iObj.Changeable)
         End Function
@@ -231,7 +231,8 @@ Namespace com.sap.bi.et.Communication.RZX2
                     If pFavorites IsNot Nothing Then AddSubtree(pFavorites.Top, iRequest, eNodes)
                 Case "03"
                     For Each lObj As RepoObject In pObjects
-                        If Lists(lObj, iRequest) AndAlso Matches(lObj, iRequest) Then eNodes.Add(ObjectRow(lObj, "O:" & lObj.Uid, ""))
+                        ' The search lists every object of the type; OPEN_MODE rules the tree views only.
+                        If lObj.Type = iRequest.OBJTYPE AndAlso Matches(lObj, iRequest) Then eNodes.Add(ObjectRow(lObj, "O:" & lObj.Uid, ""))
                     Next
                 Case "04"
                     Return GetRoles(iRequest, eNodes)
@@ -293,7 +294,8 @@ Namespace com.sap.bi.et.Communication.RZX2
                 If Not RefShows(lUid, iRequest) Then Continue For
                 Dim lObj As RepoObject = FindObject(lUid)
                 Dim lRow As RSZW_TREENODES = ObjectRow(lObj, "O:" & lUid, lKey)
-                If lObj.Type = "IC" Then
+                ' A cube is a folder of its objects, but the object itself when cubes are listed.
+                If lObj.Type = "IC" And iRequest.OBJTYPE <> "IC" Then
                     lRow.ISFOLDER = "X"
                     lRow.EXPANDER = If(Not iWhole And CubeObjects(lObj, iRequest).Count > 0, "X", "")
                 End If

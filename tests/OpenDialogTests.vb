@@ -51,10 +51,12 @@ Public Class OpenDialogTests
             Dim lDialog As BEXOpenDialog = NewDialog(lType)
             Drive(AddressOf lDialog.Run, OnOpen(Sub(f)
                                                      lViews.Add(f.ocxOpenCtrl.TreeViewSetting)
-                                                     f.cmdCancel.PerformClick()
+                                                     If lType = "IC" Then ClickNode(Tree(f, 4), Node(Tree(f, 4), "General Ledger"))
+                                                     If lType = "IC" Then f.cmdOK.PerformClick() Else f.cmdCancel.PerformClick()
                                                  End Sub))
+            lViews.Add(lDialog.SelectedItem.SAPGuid)
         Next
-        Assert.Equal(New String() {"0", "2", "4"}, lViews)
+        Assert.Equal(New String() {"0", "", "2", "", "4", "0FI_C02"}, lViews)
     End Sub
 
     <Fact>
@@ -120,11 +122,11 @@ Public Class OpenDialogTests
               Answer("OK", lSeen),
               OnOpen(Sub(f)
                          Assert.Equal("Entry not found", lSeen.Single())
-                         TypeInto(f.ctlSearchTxt, "OPEN IT")
+                         TypeInto(f.ctlSearchTxt, "TOP CUST")
                          f.cmdOK.PerformClick()
                      End Sub))
         Assert.Equal(0S, lDialog.OKCode)
-        Assert.Equal("ZFI_Q_OPEN_ITEMS", lDialog.SelectedItem.Techname)
+        Assert.Equal("ZSD_Q_CUSTOMER", lDialog.SelectedItem.Techname)
     End Sub
 
     <Fact>
@@ -170,11 +172,11 @@ Public Class OpenDialogTests
                                        s.dateTo.Value = New Date(2025, 7, 31)
                                    End Sub), lCollect,
               Cancel)
-        Assert.Equal(New String() {"Sales by Region", "Monthly Sales"}, lResults(0))
-        Assert.Equal(New String() {"ZSD_Q_REGION (Sales by Region)", "ZSD_Q_MONTH (Monthly Sales)"}, lResults(1))
-        Assert.Equal(New String() {"Balance Sheet"}, lResults(2))
+        Assert.Equal(New String() {"Sales by Region", "Monthly Sales", "Top Customers"}, lResults(0))
+        Assert.Equal(New String() {"ZSD_Q_REGION (Sales by Region)", "ZSD_Q_MONTH (Monthly Sales)", "ZSD_Q_CUSTOMER (Top Customers)"}, lResults(1))
+        Assert.Equal(New String() {"Top Customers", "Balance Sheet"}, lResults(2))
         Assert.Equal(New String() {"Balance Sheet"}, lResults(3))
-        Assert.Equal(New String() {"No entry found"}, lResults(4))
+        Assert.Equal(New String() {"Top Customers"}, lResults(4))
         Assert.Equal(New String() {"Open Items"}, lResults(5))
         Assert.Equal(New String() {"Balance Sheet"}, lResults(6))
     End Sub
