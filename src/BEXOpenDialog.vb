@@ -244,8 +244,9 @@ Public Class BEXOpenDialog
         ' Only the form's flag is cleared. pShowFavorites keeps its value for the next Run.
         Me.pForm.ShowFavorites = False
 
-        ' A form shown with ShowDialog is hidden by Close, not disposed.
+        ' A form shown with ShowDialog is hidden by Close, not disposed, so it is disposed here.
         Me.pForm.Close()
+        Me.pForm.Dispose()
 
         If Not (pParent Is Nothing) Then
             If (TypeOf pParent Is Form) Then

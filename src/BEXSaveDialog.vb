@@ -241,9 +241,10 @@ Public Class BExSaveDialog
         Me.pShowFavorites = True
 
 
-        ' A form shown with ShowDialog is hidden by Close, not disposed. It stays in pSaveForm
-        ' until the next Run replaces it.
+        ' A form shown with ShowDialog is hidden by Close, not disposed, so it is disposed here.
+        ' It stays in pSaveForm until the next Run replaces it.
         Me.pSaveForm.Close()
+        Me.pSaveForm.Dispose()
 
         If Not (pParent Is Nothing) Then
             If Not (pParent Is Nothing) Then

@@ -69,13 +69,14 @@ Friend Class BExButtonBar
 		If pButtons Is Nothing Then
             initButtons()
 		End If
+		' A repeated iID is ignored too, before its slot is shown.
+		If pButtons.Contains(iID) Then Exit Sub
 		With cmdButton.Item(CShort(pNumButtons))
 			.Visible = True
 			.Tag = iID
             .Text = iText
             .Image = BExImageServices.SAPImage(iImageId, -1)
-			' Keys the collection by iID, so a repeated iID throws here after the slot is already
-			' shown; the count is then not advanced and the next call reuses that slot.
+			' Keys the collection by iID.
 			pButtons.Add(cmdButton(pNumButtons), iID)
 		End With
 		pNumButtons = pNumButtons + 1

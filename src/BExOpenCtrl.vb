@@ -440,7 +440,7 @@ Partial Friend Class BExOpenCtrl
                 ocxButtonBar.ColorButton("B")
                 Application.DoEvents()
                 DisplayFolders()
-                RaiseEvent ButtonClicked(CStr(4), BExTextPool.R3Text("ID_OS30_BUTTON_FOLDERS", "Folders"))
+                RaiseEvent ButtonClicked("B", BExTextPool.R3Text("ID_OS30_BUTTON_FOLDERS", "Folders"))
             Else
                 ocxButtonBar.ColorButton("R")
                 Application.DoEvents()
@@ -866,12 +866,12 @@ Partial Friend Class BExOpenCtrl
                         pSelectedNode.Items.Item("UID").Text = iNode.Parent.Items.Item("UID").Text
                     End If
                 Else
-                    ' Without object selection the highlight moves to the parent folder, but
-                    ' pSelectedNode still points at the clicked item. Later operations
-                    ' therefore act on the item, not the folder.
+                    ' Without object selection the highlight and the selection move to the
+                    ' parent folder, so later operations and the event act on the folder.
                     iNode.Selected = False
                     If Not (iNode.Parent Is Nothing) Then
                         iNode.Parent.Selected = True
+                        iNode = iNode.Parent
                         pSelectedNode = iNode
                     End If
                 End If
@@ -1117,6 +1117,12 @@ Partial Friend Class BExOpenCtrl
         lparams.OBJID = lParentNode.Items.Item("UID").Text
 
         CommunicationFactory.RZX2.OpenObjectsGet(lrc, lPropertiesTable, lPastedObjects, lEXPPar, lObjectFilterTable, params)
+        If lrc <> 0 Then
+            HandleSubRc(lrc, BExTextPool.R3Text("ID_OS30_ERR_INT", "OpenObjectsGet (Expand Node) not successful"), True)
+            interruptedByServer = False
+            RaiseEvent Wait(False)
+            Exit Sub
+        End If
 
         ' The first row returned for an expand request is always dropped before the tree is
         ' filled.
@@ -1176,9 +1182,10 @@ Partial Friend Class BExOpenCtrl
             End If
 
             CommunicationFactory.RZX2.OpenObjectsGet(lrc, lProperties, ResultTable, lEXPPar, lObjectFilter, ipar_table)
-            ' A failed info-area load shows no message and leaves pInfoAreasLoaded False, so
+            ' A failed info-area load shows a message and leaves pInfoAreasLoaded False, so
             ' the next visit retries.
             If lrc <> 0 Then
+                HandleSubRc(lrc, BExTextPool.R3Text("ID_OS30_ERR_INT", "OpenObjectsGet (Display InfoAreas) not successful"), True)
                 RaiseEvent Wait(False)
                 interruptedByServer = False
                 Exit Sub
@@ -1387,8 +1394,9 @@ Partial Friend Class BExOpenCtrl
         ipar_table.Add(params)
         CommunicationFactory.RZX2.OpenObjectsGet(lRc, lProperties, lNodeTable, lEXPPar, lObjectFilter, ipar_table)
 
-        ' The results always replace the contents of search tree 1, even when the call
-        ' returned a nonzero code.
+        ' The results always replace the contents of search tree 1; a nonzero code is shown
+        ' first.
+        If lRc <> 0 Then HandleSubRc(lRc, BExTextPool.R3Text("ID_OS30_ERR_INT", "OpenObjectsGet (Search) not successful"), True)
         ShowFoundNodes(lNodeTable, 1)
 
         interruptedByServer = False
@@ -1680,6 +1688,13 @@ Partial Friend Class BExOpenCtrl
 
         ' EXECUTE
         CommunicationFactory.RZX2.TreeDeleteRFC(lRc, lParams)
+        ' On failure the node stays and eSuccessful stays False.
+        If lRc <> 0 Then
+            HandleSubRc(lRc, BExTextPool.R3Text("ID_OS30_ERR_DELETE", "Object Delete not successful"), True)
+            interruptedByServer = False
+            RaiseEvent Wait(False)
+            Exit Sub
+        End If
         lParentNode = lActualNode.Parent
         Do Until lParentNode Is Nothing
             ' An ancestor with exactly one child is removed along with the deleted node. The
@@ -1912,7 +1927,8 @@ Partial Friend Class BExOpenCtrl
                 favoriteRoleIDConcat = ff.SelectedNodeUID
                 params = Nothing         'release
                 lObjectFilter = Nothing
-                If StoreSelectedNode(favoriteRoleIDConcat) Then ff.Close()
+                StoreSelectedNode(favoriteRoleIDConcat)
+                ff.Close()
         End Select
 
     End Sub
@@ -2000,6 +2016,7 @@ Partial Friend Class BExOpenCtrl
         If lrc <> 0 Then
             HandleSubRc(lrc, BExTextPool.R3Text("ID_OS30_ERR_CREATE_FAVO", "Create Favorite not successful"), True)
             interruptedByServer = False
+            RaiseEvent Wait(False)
             Exit Function
         End If
 

@@ -295,9 +295,15 @@ Partial Friend Class BExOpenForm
 
         ' Results come back in the caller's etNodes table. The other output tables are filled but
         ' not used here.
-        CommunicationFactory.RZX2.OpenObjectsGet(tmpTreeViewSetting, etProps, etNodes, etOOBJ, etFilter, itOpenObj)
-
-        ocxOpenCtrl.interruptedByServer = False
+        ' When the call throws, the flag and the cursor are reset before the error goes on.
+        Try
+            CommunicationFactory.RZX2.OpenObjectsGet(tmpTreeViewSetting, etProps, etNodes, etOOBJ, etFilter, itOpenObj)
+        Catch
+            ocxOpenCtrl_Wait(False)
+            Throw
+        Finally
+            ocxOpenCtrl.interruptedByServer = False
+        End Try
     End Sub
 #End Region
 
@@ -309,7 +315,8 @@ Partial Friend Class BExOpenForm
     End Sub
 
     Private Sub BExOpenForm_Paint(ByVal iEventSender As Object, ByVal iEventArgs As System.Windows.Forms.PaintEventArgs) Handles Me.Paint, picFooter.Paint
-        ocxToolbar.Visible = True
+        ' For AL the toolbar stays hidden, as init left it.
+        ocxToolbar.Visible = pObjectType <> "AL"
     End Sub
 
     ''' <summary>
@@ -347,7 +354,7 @@ Partial Friend Class BExOpenForm
             Me.Height = gcMinHeight
         End If
 
-        ' Hidden during layout and shown again by the Paint handler.
+        ' Hidden during layout and shown again by the Paint handler, except for AL.
         ocxToolbar.Visible = False
         'Header
         picHeader.SetBounds(0, gcBorderWidth, Me.Width, 0, BoundsSpecified.Y Or BoundsSpecified.Width Or BoundsSpecified.X)

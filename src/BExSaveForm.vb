@@ -309,9 +309,9 @@ Friend Class BExSaveForm
         If (Trim(ctlDescription.Text) = vbNullString) Then
             cmdSave.Enabled = False
         Else
-            ' Save needs a non-blank description, plus a non-blank technical name whenever that
-            ' field is visible.
-            If (Not ctlTechname.Visible Or Trim(ctlTechname.Text) <> vbNullString) Then
+            ' Save needs a non-blank description, plus a non-blank technical name whenever init
+            ' shows that field. Visible itself reads False until the form is shown.
+            If (pDisableInput Or pObjectType = "CR" Or pObjectType = "WB" Or pObjectType = "MA" Or Trim(ctlTechname.Text) <> vbNullString) Then
                 cmdSave.Enabled = True
             Else
                 cmdSave.Enabled = False
@@ -478,8 +478,8 @@ Friend Class BExSaveForm
     End Sub
 	
 	Private Sub BExSaveForm_Paint(ByVal iEventSender As System.Object, ByVal iEventArgs As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
-		' Runs on every repaint, so the toolbar is shown again even where init hid it for MA.
-		ocxToolbar.Visible = True
+		' Runs on every repaint; for MA the toolbar stays hidden, as init left it.
+		ocxToolbar.Visible = pObjectType <> "MA"
 	End Sub
 	
 	Private Sub BExSaveForm_Closing(ByVal iEventSender As System.Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
@@ -637,11 +637,14 @@ Friend Class BExSaveForm
             lFolderNameForm.ShowDialog()
 			
             ' OKCode 1 from the folder-name dialog means cancel; no server call is made.
+            ' The name dialog is disposed once its result is read.
             If lFolderNameForm.OKCode() = 1 Then
                 '* cancel - do nothing - return to Save Dialog
+                lFolderNameForm.Dispose()
                 Exit Sub
             Else
                 lFolderName = lFolderNameForm.ctlFolderName.Text()
+                lFolderNameForm.Dispose()
             End If
 			
             '* Create folder parameters for Create Folder RFC
@@ -660,6 +663,7 @@ Friend Class BExSaveForm
             '* Execute Create Folder RFC
 			CommunicationFactory.RZX2.NodeManipulation(lErrno, lIParTab, lEParTab, lNodeInfo)
 			If lErrno <> 0 Then
+				CommunicationFactory.HandleSubRC(lErrno, BExTextPool.R3Text("ID_OS30_ERR_FOLDER", "Create Folder not successful"), True)
 				ocxOpenCtrl.interruptedByServer = False
 				Exit Sub
 			End If

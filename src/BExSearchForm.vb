@@ -67,10 +67,13 @@ Friend Class BExSearchForm
 		Else
 			SearchParams.SearchByName = False
 		End If
-        ' Username is set only for "by user". "by me" and "all users" leave whatever value it
-        ' already held.
+        ' "by user" sends the typed user, "by me" the logged-on user and "all users" none.
         If rdbUserObjects.Checked Then
             SearchParams.Username = cmbUser.Text
+        ElseIf rdbMyObjects.Checked Then
+            SearchParams.Username = Communication.CommunicationFactory.SAPConnection.User
+        Else
+            SearchParams.Username = ""
         End If
 		' "00" means no interval restriction. It is also what gets sent when the specific-dates or
 		' all-time option is chosen.

@@ -147,9 +147,10 @@ Friend Class FavoritesTreeForm
 		Dim ReturnCode As Short = cFolderNameDialog.OKCode
         ' An OKCode of 1 from the name dialog means it was cancelled, so nothing is sent to the
         ' server.
-        If ReturnCode = 1 Then Exit Sub
+        If ReturnCode = 1 Then cFolderNameDialog.Dispose() : Exit Sub
 		
 		Dim FolderName As String = cFolderNameDialog.ctlFolderName.Text
+		cFolderNameDialog.Dispose()
 		
 		InProperty = New com.sap.bi.et.Communication.RZX2.RZX2_IPAR_NODE_PROPERTIES
 		
@@ -220,6 +221,7 @@ Friend Class FavoritesTreeForm
                 lChildNode = FavoritesTree.AddEx(lParentNode, BExTree.BExTreeConst.TreeAddType.Child, NodeID, NodeText, lIconIndex, lIconOpenIndex, BExTree.BExTreeConst.TreeNodeType.FOLDER, cNewFolder.OBJTECHNAME)
                 lChildNode.EnsureVisible()
                 lChildNode.Items.Item("UID").Text = (cNewFolder.OBJUID)
+                lChildNode.Items.Item("Techname").Text = (cNewFolder.OBJTECHNAME)
                 lChildNode.IsFolder = True
                 lChildNode.Selected = True
 
@@ -287,9 +289,8 @@ Friend Class FavoritesTreeForm
                 pText = cNodeTreeIn.OBJTEXT
                 pExpander = (cNodeTreeIn.EXPANDER = "X") Or (cNodeTreeIn.EXPANDER = "1")
                 pExpanded = (cNodeTreeIn.EXPANDED = "X") Or (cNodeTreeIn.EXPANDED = "1")
-                ' ICONID must be numeric here; unlike CreateNewFolderFrontend there is no fallback
-                ' for an empty value.
-                pIconId = Integer.Parse(cNodeTreeIn.ICONID)
+                ' As in CreateNewFolderFrontend, an empty ICONID falls back to the folder icon.
+                pIconId = If(cNodeTreeIn.ICONID = "", 665, Integer.Parse(cNodeTreeIn.ICONID))
 
                 If pParentId = "" Then
                     pNewNode = FavoritesTree.AddEx(Nothing, BExTree.BExTreeConst.TreeAddType.Root, pId, pText, pIconId, pIconId, IIf(pIsFolder = True, BExTree.BExTreeConst.TreeNodeType.FOLDER, BExTree.BExTreeConst.TreeNodeType.NODE), cNodeTreeIn.OBJTECHNAME)
@@ -398,6 +399,7 @@ Friend Class FavoritesTreeForm
             CommunicationFactory.RZX2.NodeManipulation(iReturnCode, InProperties, OutProperties, OutNodes)
             If iReturnCode <> 0 Then
                 CommunicationFactory.HandleSubRc(iReturnCode, BExTextPool.R3Text("ID_OS30_ERR_FOLDER_DEL", "Delete Folder not successful"), True)
+                Exit Sub
             End If
 
 			Call DeleteNodeFrontend

@@ -23,7 +23,7 @@ Friend Class FolderNameForm
 	End Property
 	
 	''' <summary>
-	''' 0 after OK, 1 after Cancel; the Short field starts at 0.
+	''' 0 after OK, 1 after Cancel or the close box.
 	''' </summary>
 	Public ReadOnly Property OKCode() As Short
 		Get
@@ -73,6 +73,8 @@ Friend Class FolderNameForm
 	Private Sub FolderNameForm_Closing(ByVal eventSender As System.Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 		Dim iCancel As Boolean = iEventArgs.Cancel
 		iEventArgs.Cancel = iCancel
+		' The close box ends the dialog without OK, so it counts as Cancel.
+		If Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then pOKCode = 1
 		
 	End Sub
 End Class

@@ -27,7 +27,7 @@ Friend Class RolesTreeForm
     Private Sub InitTree()
         'erzeugen der spalten // create columns
         Me.RolesTree.Columns.AddColumns(New String() {"Level", "Image", "Text", _
-                 "UID", "Techname", "IsFolder"})
+                 "UID", "ObjType", "Techname", "IsFolder"})
 
         'mit setzen und hides // with hierarchycolumnindex and hide routine
         Me.RolesTree.HierarchyColumnIndex = 2
@@ -81,11 +81,12 @@ Friend Class RolesTreeForm
     End Property
     ''' <summary>
     ''' This returns the selected node's key, not the UID column text. pSelectedNode is only set
-    ''' through RolesTree_SelChange, so Init must have run before this is read.
+    ''' through RolesTree_SelChange, so Init must have run before this is read; with no folder to
+    ''' select it returns Nothing.
     ''' </summary>
     Public ReadOnly Property SelectedNodeUID() As String
         Get
-            SelectedNodeUID = pSelectedNode.Key
+            If Not pSelectedNode Is Nothing Then SelectedNodeUID = pSelectedNode.Key
         End Get
     End Property
 
@@ -121,6 +122,8 @@ Friend Class RolesTreeForm
     Private Sub RolesTreeForm_Closing(ByVal iEventSender As Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
         iEventArgs.Cancel = iEventArgs.Cancel
+        ' The close box ends the dialog without OK, so it counts as Cancel.
+        If Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then pOKCode = 1
 
     End Sub
 
@@ -211,7 +214,7 @@ Friend Class RolesTreeForm
                 Text = lTreeNodes.OBJTEXT
                 IsExpander = lTreeNodes.EXPANDER = BExConstants.XML_GenericTrue_X Or lTreeNodes.EXPANDER = BExConstants.XML_GenericTrue_1
                 IsExpanded = (lTreeNodes.EXPANDED = BExConstants.XML_GenericTrue_X Or lTreeNodes.EXPANDED = BExConstants.XML_GenericTrue_1)
-                Image = CType(lTreeNodes.ICONID, Integer)
+                Image = If(lTreeNodes.ICONID = "", 665, CType(lTreeNodes.ICONID, Integer))
 
                 ' Every row with an empty parent id becomes a root node.
                 If Parentid = Rsiconst_EmptyString Then
@@ -309,8 +312,8 @@ Friend Class RolesTreeForm
                 Text = lTreeNodes.OBJTEXT
                 IsExpander = lTreeNodes.EXPANDER = BExConstants.XML_GenericTrue_X Or lTreeNodes.EXPANDER = BExConstants.XML_GenericTrue_1
                 IsExpanded = (lTreeNodes.EXPANDED = BExConstants.XML_GenericTrue_X Or lTreeNodes.EXPANDED = BExConstants.XML_GenericTrue_1)
-                ' Integer.Parse throws a FormatException on an empty or non-numeric ICONID.
-                Image = Integer.Parse(lTreeNodes.ICONID)
+                ' An empty ICONID falls back to the folder icon; a non-numeric one throws.
+                Image = If(lTreeNodes.ICONID = "", 665, Integer.Parse(lTreeNodes.ICONID))
 
                 If Parentid = Rsiconst_EmptyString Then
                     ' First Node
@@ -341,11 +344,13 @@ Friend Class RolesTreeForm
             End If
         Next lTreeNodes
 
-        ' This relies on the tree holding at least one node after the loop. SelChange is called
-        ' directly so that pSelectedNode is set even if selecting raises no event.
-        Me.RolesTree.NodesI(1).Selected = True
-        Me.RolesTree.NodesI(1).EnsureVisible()
-        Call RolesTree_SelChange(Me.RolesTree.NodesI(1), 0)
+        ' The first node, if any, is selected. SelChange is called directly so that pSelectedNode
+        ' is set even if selecting raises no event.
+        If Me.RolesTree.Nodes.Count > 1 Then
+            Me.RolesTree.NodesI(1).Selected = True
+            Me.RolesTree.NodesI(1).EnsureVisible()
+            Call RolesTree_SelChange(Me.RolesTree.NodesI(1), 0)
+        End If
 
         Me.RolesTree.ScreenUpdate = True
     End Sub

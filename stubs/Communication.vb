@@ -22,6 +22,13 @@ Namespace com.sap.bi.et.Communication
                 Return Repository.Current.ServerVersion
             End Get
         End Property
+
+        ''' <summary>The user logged on to the server.</summary>
+        Public ReadOnly Property User() As String
+            Get
+                Return Repository.Current.User
+            End Get
+        End Property
     End Class
 
     Public Class CommunicationFactory

@@ -1,4 +1,5 @@
 Imports com.sap.bi.et.common.BExTree
+Imports com.sap.bi.et.Communication
 
 ''' <summary>The open dialog, run as a host runs it and answered as a user answers it.</summary>
 Public Class OpenDialogTests
@@ -47,16 +48,17 @@ Public Class OpenDialogTests
     <Fact>
     Public Sub TheStartViewIsHistoryWithEntriesElseRolesOrInfoAreas()
         Dim lViews As New List(Of String)
-        For Each lType As String In New String() {"QU", "HT", "IC"}
+        For Each lType As String In New String() {"QU", "HT", "IC", "AL"}
             Dim lDialog As BEXOpenDialog = NewDialog(lType)
             Drive(AddressOf lDialog.Run, OnOpen(Sub(f)
-                                                     lViews.Add(f.ocxOpenCtrl.TreeViewSetting)
+                                                     f.Refresh()
+                                                     lViews.Add(f.ocxOpenCtrl.TreeViewSetting & " " & f.ocxToolbar.Visible)
                                                      If lType = "IC" Then ClickNode(Tree(f, 4), Node(Tree(f, 4), "General Ledger"))
                                                      If lType = "IC" Then f.cmdOK.PerformClick() Else f.cmdCancel.PerformClick()
                                                  End Sub))
             lViews.Add(lDialog.SelectedItem.SAPGuid)
         Next
-        Assert.Equal(New String() {"0", "", "2", "", "4", "0FI_C02"}, lViews)
+        Assert.Equal(New String() {"0 True", "", "2 True", "", "4 True", "0FI_C02", "4 False", ""}, lViews)
     End Sub
 
     <Fact>
@@ -165,6 +167,11 @@ Public Class OpenDialogTests
                                        s.chkInfoCube.Checked = True
                                        s.edtInfoCube.Text = "0SD_C01"
                                    End Sub), lCollect,
+              lOpenSearch, lSearch(Sub(s)
+                                       s.rdbMyObjects.Checked = True
+                                       s.chkInfoCube.Checked = True
+                                       s.edtInfoCube.Text = "0SD_C01"
+                                   End Sub), lCollect,
               lOpenSearch, lSearch(Sub(s) s.cmbTimeInterval.SelectedIndex = 0), lCollect,
               lOpenSearch, lSearch(Sub(s)
                                        s.rdbSpecTime.Checked = True
@@ -177,8 +184,9 @@ Public Class OpenDialogTests
         Assert.Equal(New String() {"Top Customers", "Balance Sheet"}, lResults(2))
         Assert.Equal(New String() {"Balance Sheet"}, lResults(3))
         Assert.Equal(New String() {"Top Customers"}, lResults(4))
-        Assert.Equal(New String() {"Open Items"}, lResults(5))
-        Assert.Equal(New String() {"Balance Sheet"}, lResults(6))
+        Assert.Equal(New String() {"Sales by Region", "Monthly Sales"}, lResults(5))
+        Assert.Equal(New String() {"Open Items"}, lResults(6))
+        Assert.Equal(New String() {"Balance Sheet"}, lResults(7))
     End Sub
 
     <Fact>
@@ -213,6 +221,7 @@ Public Class OpenDialogTests
                                                                    q.cmdOK.PerformClick()
                                                                End Sub)
         Dim lUses As New List(Of String)
+        Dim lSeen As New List(Of String)
         Drive(AddressOf lDialog.Run,
               lDelete(0, "Sales by Region"), Answer("Yes"),
               OnForm(Of Form)(Sub(u)
@@ -224,6 +233,15 @@ Public Class OpenDialogTests
                          Assert.NotNull(Node(Tree(f, 0), "Sales by Region"))
                          Assert.Null(Node(Tree(f, 0), "Old History"))
                          View(f.ocxOpenCtrl, "R")
+                         Expand(Node(Tree(f, 2), "Sales Manager"))
+                         Expand(Node(Tree(f, 2), "Reports"))
+                         ' Another session removes the entry first, so the server refuses.
+                         Dim lId As String = Node(Tree(f, 2), "Role Stale").Items("QueryRoleId").Text
+                         CommunicationFactory.RZX2.TreeDeleteRFC(0, New RSZW_IPAR_OBJ_DELETETable From {New RSZW_IPAR_OBJ_DELETE With {.ROLE = Left(lId, 30), .NODE = Mid(lId, 31, 10)}})
+                     End Sub),
+              lDelete(2, "Role Stale"), lAnswerDelete(False), Answer("OK", lSeen),
+              OnOpen(Sub(f)
+                         Assert.Equal({"Object Delete not successful (return code 4)"}, lSeen)
                          Expand(Node(Tree(f, 2), "Sales Manager"))
                          Expand(Node(Tree(f, 2), "Reports"))
                      End Sub),
@@ -292,11 +310,12 @@ Public Class OpenDialogTests
     <Fact>
     Public Sub AddToRoleStoresTheEntryInThePickedRoleFolder()
         Dim lDialog As BEXOpenDialog = NewDialog("QU")
+        Dim lAddToRole As Func(Of Boolean) = OnOpen(Sub(f)
+                                                        ClickNode(Tree(f, 0), Node(Tree(f, 0), "Top Customers"))
+                                                        Tool(f.TBB_NEW_ROLE_ITEM)
+                                                    End Sub)
         Drive(AddressOf lDialog.Run,
-              OnOpen(Sub(f)
-                         ClickNode(Tree(f, 0), Node(Tree(f, 0), "Top Customers"))
-                         Tool(f.TBB_NEW_ROLE_ITEM)
-                     End Sub),
+              lAddToRole, OnForm(Of RolesTreeForm)(Sub(r) r.Close()), lAddToRole,
               OnForm(Of RolesTreeForm)(Sub(r)
                                            Assert.Equal({"Sales Manager", "Controller"}, Texts(r.RolesTree))
                                            Expand(Node(r.RolesTree, "Sales Manager"))
@@ -308,7 +327,7 @@ Public Class OpenDialogTests
                          View(f.ocxOpenCtrl, "R")
                          Expand(Node(Tree(f, 2), "Sales Manager"))
                          Expand(Node(Tree(f, 2), "Reports"))
-                         Assert.NotNull(Node(Tree(f, 2), "Top Customers"))
+                         Assert.Equal("Reports", Node(Tree(f, 2), "Top Customers").Parent.Items("Text").Text)
                      End Sub), Cancel)
     End Sub
 

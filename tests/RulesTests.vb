@@ -55,12 +55,22 @@ Public Class RulesTests
     End Sub
 
     <Fact>
-    Public Sub TheRolesPickerTakesOnlyFoldersWhoseParentIsThere()
+    Public Sub ThePickersTakeOnlyFoldersWhoseParentIsThereAnyIconAndNone()
+        Dim lKey As String = "ZROLE".PadRight(30) & "0000000001"
+        Dim lNoIcon As RSZW_TREENODES = Row("F5", lKey, "X")
+        lNoIcon.ICONID = ""
         Using lForm As New RolesTreeForm
-            Dim lKey As String = "ZROLE".PadRight(30) & "0000000001"
-            lForm.Init(Table(Row(lKey, "", "X"), Row("F2", lKey, "1"), Row("E3", lKey, ""), Row("F4", "MISSING", "X")))
-            Assert.Equal({lKey, "F2"}, Texts(lForm.RolesTree))
+            lForm.Init(Table(Row(lKey, "", "X"), Row("F2", lKey, "1"), Row("E3", lKey, ""), Row("F4", "MISSING", "X"), lNoIcon))
+            Assert.Equal({lKey, "F2", "F5"}, Texts(lForm.RolesTree))
             Assert.Equal(lKey, lForm.SelectedNodeUID)
+        End Using
+        Using lForm As New RolesTreeForm
+            lForm.Init(Table(Row("E1", "", "")))
+            Assert.Empty(Texts(lForm.RolesTree))
+        End Using
+        Using lForm As New FavoritesTreeForm
+            lForm.Init(Table(Row(lKey, "", "X"), lNoIcon))
+            Assert.Equal({lKey, "F5"}, Texts(lForm.FavoritesTree))
         End Using
     End Sub
 

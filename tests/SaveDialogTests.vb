@@ -1,4 +1,5 @@
 Imports com.sap.bi.et.common.BExTree
+Imports com.sap.bi.et.Communication
 
 ''' <summary>The save dialog, run as a host runs it and answered as a user answers it.</summary>
 Public Class SaveDialogTests
@@ -67,26 +68,51 @@ Public Class SaveDialogTests
         Drive(AddressOf lDialog.Run, lSave, Answer("No", lSeen),
               OnSave(Sub(f)
                          Assert.True(f.Visible)
-                         ClickNode(Tree(f), Node(Tree(f), "Open Items"))
+                         Tool(f.TBB_CREATE_FOLDER)
+                     End Sub), OnForm(Of FolderNameForm)(Sub(d)
+                                                            d.ctlFolderName.Text = "Gone"
+                                                            d.cmdOK.PerformClick()
+                                                        End Sub),
+              OnSave(Sub(f)
+                         ' Another session removes the new folder before Save.
+                         Dim lKey As String = Node(Tree(f), "Gone").Key
+                         Dim lRows As New RZX2_IPAR_NODE_PROPERTIESTable From {New RZX2_IPAR_NODE_PROPERTIES With {.MODE = "D", .ROLE = Left(lKey, 30), .NODE = Mid(lKey, 31, 10)}}
+                         CommunicationFactory.RZX2.NodeManipulation(0, lRows, New RZX2_EPAR_NODE_PROPERTIESTable, New RSZW_TREENODESTable)
                          f.cmdSave.PerformClick()
                      End Sub), Answer("OK", lSeen),
-              OnSave(Sub(f) ClickNode(Tree(f), Node(Tree(f), "Favorites"))), lSave, Answer("Yes", lSeen))
+              OnSave(Sub(f)
+                         ClickNode(Tree(f), Node(Tree(f), "Open Items"))
+                         Assert.Equal("Favorites", Selected(f))
+                     End Sub), lSave, Answer("Yes", lSeen))
         Assert.Equal({"Do you want to overwrite Region ?", "Object Check not successful (return code 8)", "Do you want to overwrite Region ?"}, lSeen)
         Assert.Equal(0S, lDialog.OKCode)
         Assert.True(lDialog.SavedObject.Overwritten)
+        Assert.Equal("SAP_BW__FAVORITES_BWUSER".PadRight(30) & "0000000001", lDialog.SavedObject.TreeID)
     End Sub
 
     <Fact>
     Public Sub FoldersAreCreatedAndDeletedButNotTheFavoritesRoot()
         Dim lDialog As BExSaveDialog = NewDialog("QU")
         Dim lSeen As New List(Of String)
+        Dim lCount As Integer
         Dim lName As Func(Of String, Func(Of Boolean)) = Function(n) OnForm(Of FolderNameForm)(Sub(d)
                                                                                                   d.ctlFolderName.Text = n
                                                                                                   d.cmdOK.PerformClick()
                                                                                               End Sub)
         Drive(AddressOf lDialog.Run,
               OnSave(Sub(f) Tool(f.TBB_DELETE_FOLDER)), Answer("OK", lSeen),
-              OnSave(Sub(f) Tool(f.TBB_CREATE_FOLDER)), lName(" "), Answer("OK", lSeen), lName("Drafts"),
+              OnSave(Sub(f)
+                         lCount = Texts(Tree(f)).Count
+                         Tool(f.TBB_CREATE_FOLDER)
+                     End Sub), OnForm(Of FolderNameForm)(Sub(d) d.Close()),
+              OnSave(Sub(f)
+                         Assert.Equal(lCount, Texts(Tree(f)).Count)
+                         Tool(f.TBB_CREATE_FOLDER)
+                     End Sub), lName(" "), Answer("OK", lSeen),
+              OnForm(Of FolderNameForm)(Sub(d)
+                                            d.ctlFolderName.Text = "Drafts"
+                                            d.AcceptButton.PerformClick()
+                                        End Sub),
               OnSave(Sub(f)
                          Assert.Equal("Drafts", Selected(f))
                          Assert.Equal("Favorites", Node(Tree(f), "Drafts").Parent.Items("Text").Text)
@@ -124,6 +150,7 @@ Public Class SaveDialogTests
     <Fact>
     Public Sub ThePropertiesToggleShowsAndHidesTheSelectedNodesProperties()
         Dim lDialog As BExSaveDialog = NewDialog("QU")
+        lDialog.EnableObjectSelection = True
         Dim lProperties As New List(Of String)
         Drive(AddressOf lDialog.Run,
               OnSave(Sub(f)
@@ -160,11 +187,15 @@ Public Class SaveDialogTests
     <Fact>
     Public Sub TheTechnicalNameFieldFollowsTheTypeAndDisableInput()
         Dim lShown As New List(Of Boolean)
-        Dim lTypes As String() = {"QU", "CR", "QU"}
-        For i As Integer = 0 To 2
+        Dim lTypes As String() = {"QU", "CR", "QU", "MA"}
+        For i As Integer = 0 To 3
             Dim lDialog As BExSaveDialog = NewDialog(lTypes(i))
             lDialog.DisableInput = i = 2
+            lDialog.Description = "Preset"
             Drive(AddressOf lDialog.Run, OnSave(Sub(f)
+                                                     f.Refresh()
+                                                     lShown.Add(f.ocxToolbar.Visible)
+                                                     Assert.Equal(i <> 0, f.cmdSave.Enabled)
                                                      If i = 0 Then
                                                          f.ctlTechname.Text = "zq-new query_1"
                                                          Assert.Equal("ZQNEWQUERY_1", f.ctlTechname.Text)
@@ -178,7 +209,7 @@ Public Class SaveDialogTests
                                                      Next
                                                  End Sub), Cancel)
         Next
-        Assert.Equal({True, True, False, True, False, False}, lShown)
+        Assert.Equal({True, True, True, True, False, True, True, False, False, False, False, True}, lShown)
     End Sub
 
 End Class
