@@ -178,8 +178,7 @@ Public Class BExSaveDialog
         End Set
     End Property
     Public Sub Run() Implements IBExSaveDialog.Run
-        Dim TextSpace1 As String
-        TextSpace1 = BExTextPool.R3Text("X", "X")  'fix for empty text in Save Form
+        BExTextPool.R3Text("X", "X")  'fix for empty text in Save Form
 
 
         ' The server version is written to the trace on every Run, before the form is built.

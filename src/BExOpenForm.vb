@@ -321,20 +321,15 @@ Partial Friend Class BExOpenForm
 
     ''' <summary>
     ''' Closing by the window's close box or the system menu bypasses both buttons. The code is
-    ''' therefore forced to "cancelled" unless an OK path already set it to 0. The cancel flag is
-    ''' read and written back unchanged, so closing is never blocked here.
+    ''' therefore forced to "cancelled" unless an OK path already set it to 0. Closing is never
+    ''' blocked here.
     ''' </summary>
     Private Sub BExOpenForm_Closing(ByVal eventSender As Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        Dim tmpIsValidInput As Boolean
-
-        tmpIsValidInput = iEventArgs.Cancel
-
         ''message to the caller
         If pOKCode = 2 Then
             'event was not fired by cmdOK_Click. No "good" click, or "bad" click followed correction.
             pOKCode = 1
         End If
-        iEventArgs.Cancel = tmpIsValidInput
     End Sub
 
     Private Sub BExOpenForm_Resize(ByVal iEventSender As System.Object, ByVal iEventArgs As System.EventArgs) Handles MyBase.Resize

@@ -483,9 +483,6 @@ Friend Class BExSaveForm
 	End Sub
 	
 	Private Sub BExSaveForm_Closing(ByVal iEventSender As System.Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-		Dim lCancel As Boolean
-		
-		lCancel = iEventArgs.Cancel
 		' Code 2 means neither Save nor Cancel set a code, so closing from the window frame counts
 		' as a cancel. Overwritten is not reset here, unlike cmdCancel_Click.
 		If pOKCode = 2 Then
@@ -497,10 +494,6 @@ Friend Class BExSaveForm
 			pSavedObject.Node = ""
 			pSavedObject.Role = ""
 		End If
-		
-		' Writes back the incoming Cancel value unchanged, so this handler never blocks or forces
-		' a close.
-		iEventArgs.Cancel = lCancel
 	End Sub
 
     Private Sub OcxOpenCtrl_MenuFolderCreateClicked() Handles ocxOpenCtrl.MenuFolderCreateClicked

@@ -239,10 +239,6 @@ Friend Class BExSearchForm
         Me.Close()
     End Sub
 
-    Private Sub BExSearchForm_Closing(ByVal iEventSender As Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim Cancel As Boolean = iEventArgs.Cancel
-        iEventArgs.Cancel = Cancel
-    End Sub
 	Private Sub BExSearchForm_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Closed
 		pGlobalData = Nothing
 	End Sub

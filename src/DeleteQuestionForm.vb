@@ -58,9 +58,4 @@ Friend Class DeleteQuestionForm : Inherits System.Windows.Forms.Form
         rdbDeleteCompletely.Text = BExTextPool.R3Text("ID_OS30_RDB_COMPLETELY", "Delete Object")
         rdbDeleteFromRole.Text = BExTextPool.R3Text("ID_OS30_RDB_FROM_ROLE", "Delete only the reference in your role/favorite")
     End Sub
-
-    Private Sub DeleteQuestionForm_Closing(ByVal iEventSender As Object, ByVal cEventArgs As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        Dim Cancel As Boolean = cEventArgs.Cancel
-        cEventArgs.Cancel = Cancel
-    End Sub
 End Class

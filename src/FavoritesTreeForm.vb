@@ -349,16 +349,11 @@ Friend Class FavoritesTreeForm
 
     'Catch the form closing event ...
     Private Sub FavoritesTreeForm_Closing(ByVal iEventSender As Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        ' Cancel is written back unchanged, so this handler never blocks closing.
-        Dim pCancel As System.Boolean = iEventArgs.Cancel
-
         ' Closing with the window button leaves OKCode at 2, which is reported as cancel.
         If Me.pOKCode = 2 Then
             'Set OKCode to cancel
             Me.pOKCode = 1
         End If
-
-        iEventArgs.Cancel = pCancel
     End Sub
 
     ''' <summary>

@@ -71,8 +71,6 @@ Friend Class FolderNameForm
 	End Sub
 	
 	Private Sub FolderNameForm_Closing(ByVal eventSender As System.Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-		Dim iCancel As Boolean = iEventArgs.Cancel
-		iEventArgs.Cancel = iCancel
 		' The close box ends the dialog without OK, so it counts as Cancel.
 		If Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then pOKCode = 1
 		

@@ -120,8 +120,6 @@ Friend Class RolesTreeForm
     End Sub
 
     Private Sub RolesTreeForm_Closing(ByVal iEventSender As Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-
-        iEventArgs.Cancel = iEventArgs.Cancel
         ' The close box ends the dialog without OK, so it counts as Cancel.
         If Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then pOKCode = 1
 
