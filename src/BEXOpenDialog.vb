@@ -189,19 +189,17 @@ Public Class BEXOpenDialog
         pForm.GlobalData = Me.pGlobalData
 
 
-        Dim myParent As Object
         Dim RestoreCursor As Cursor
-        myParent = pParent
         ' RestoreCursor is only assigned for a Form or UserControl parent. The restore step tests
         ' the same two types, so it only reads an assigned value.
         If Not (pParent Is Nothing) Then
-            If (TypeOf myParent Is Form) Then
-                With CType(myParent, Form)
+            If (TypeOf pParent Is Form) Then
+                With CType(pParent, Form)
                     RestoreCursor = .Cursor
                     .Cursor = System.Windows.Forms.Cursors.Default
                 End With
-            ElseIf (TypeOf myParent Is UserControl) Then
-                With CType(myParent, UserControl)
+            ElseIf (TypeOf pParent Is UserControl) Then
+                With CType(pParent, UserControl)
                     RestoreCursor = .Cursor
                     .Cursor = System.Windows.Forms.Cursors.Default
                 End With

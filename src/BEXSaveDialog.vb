@@ -187,16 +187,15 @@ Public Class BExSaveDialog
         pSaveForm.GlobalData = Me.pGlobalData
         ' RestoreCursor is only assigned for a Form or UserControl parent. The restore step below
         ' tests the same two types, so it never reads an unassigned value.
-        Dim myParent As Object, RestoreCursor As Cursor
-        myParent = pParent
+        Dim RestoreCursor As Cursor
         If Not (pParent Is Nothing) Then
-            If (TypeOf myParent Is Form) Then
-                With CType(myParent, Form)
+            If (TypeOf pParent Is Form) Then
+                With CType(pParent, Form)
                     RestoreCursor = .Cursor
                     .Cursor = System.Windows.Forms.Cursors.Default
                 End With
-            ElseIf (TypeOf myParent Is UserControl) Then
-                With CType(myParent, UserControl)
+            ElseIf (TypeOf pParent Is UserControl) Then
+                With CType(pParent, UserControl)
                     RestoreCursor = .Cursor
                     .Cursor = System.Windows.Forms.Cursors.Default
                 End With
@@ -246,12 +245,10 @@ Public Class BExSaveDialog
         Me.pSaveForm.Dispose()
 
         If Not (pParent Is Nothing) Then
-            If Not (pParent Is Nothing) Then
-                If (TypeOf pParent Is Form) Then
-                    CType(pParent, Form).Cursor = RestoreCursor
-                ElseIf (TypeOf pParent Is UserControl) Then
-                    CType(pParent, UserControl).Cursor = RestoreCursor
-                End If
+            If (TypeOf pParent Is Form) Then
+                CType(pParent, Form).Cursor = RestoreCursor
+            ElseIf (TypeOf pParent Is UserControl) Then
+                CType(pParent, UserControl).Cursor = RestoreCursor
             End If
         End If
     End Sub

@@ -71,7 +71,7 @@ Friend Class BExButtonBar
 		End If
 		' A repeated iID is ignored too, before its slot is shown.
 		If pButtons.Contains(iID) Then Exit Sub
-		With cmdButton.Item(CShort(pNumButtons))
+		With cmdButton.Item(pNumButtons)
 			.Visible = True
 			.Tag = iID
             .Text = iText
@@ -91,7 +91,7 @@ Friend Class BExButtonBar
 		Dim Cnt As Integer
         
 		For Cnt = 0 To gcMaxButtons - 1
-			With cmdButton.Item(CShort(Cnt))
+			With cmdButton.Item(Cnt)
 				' Buttons stack from the top; with a height of 900, slot 3 starts at 2700.
 				.Top = Cnt * gcButtonHeight
 				.Left = 0

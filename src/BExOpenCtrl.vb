@@ -191,7 +191,7 @@ Partial Friend Class BExOpenCtrl
         Get
             ' Built anew on every read. GetTemplateURL and GetQueryURL append their parameters
             ' directly to it.
-            URLBase = BExURLServices.ConstructURL3x(CType(UrlService.InternetUrl, UrlService), "cmd=ldoc&", -99, "", Nothing, Nothing)
+            URLBase = BExURLServices.ConstructURL3x(UrlService.InternetUrl, "cmd=ldoc&", -99, "", Nothing, Nothing)
         End Get
     End Property
 
@@ -1057,10 +1057,10 @@ Partial Friend Class BExOpenCtrl
     Private Sub ocxTree_2_ExpandNoChildren(ByVal iSender As Object, ByVal iArgs As BExTree.IBExTreeNodeEventArgs) Handles _ocxTree2.ExpandNoChildren
         ocxTree_ExpandNoChildren(2, iArgs.Node.Key)
     End Sub
-    Private Sub ocxTree_3_ExpandNoChildren(ByVal iSsender As Object, ByVal iArgs As BExTree.IBExTreeNodeEventArgs) Handles _ocxTree3.ExpandNoChildren
+    Private Sub ocxTree_3_ExpandNoChildren(ByVal iSender As Object, ByVal iArgs As BExTree.IBExTreeNodeEventArgs) Handles _ocxTree3.ExpandNoChildren
         ocxTree_ExpandNoChildren(3, iArgs.Node.Key)
     End Sub
-    Private Sub ocxTree_4_ExpandNoChildren(ByVal iSsender As Object, ByVal iArgs As BExTree.IBExTreeNodeEventArgs) Handles _ocxTree4.ExpandNoChildren
+    Private Sub ocxTree_4_ExpandNoChildren(ByVal iSender As Object, ByVal iArgs As BExTree.IBExTreeNodeEventArgs) Handles _ocxTree4.ExpandNoChildren
         ocxTree_ExpandNoChildren(4, iArgs.Node.Key)
     End Sub
 

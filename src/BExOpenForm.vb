@@ -275,7 +275,7 @@ Partial Friend Class BExOpenForm
         Dim IOOBJ As RSZW_IPAR_OOBJGET
 
         Dim etOOBJ As RSZW_EPAR_OOBJGETTable
-        Dim tmpTreeViewSetting As Integer
+        Dim lRc As Integer
 
 
         ' While this flag is True, the OK, Cancel, toolbar and history-pick handlers return at
@@ -297,7 +297,7 @@ Partial Friend Class BExOpenForm
         ' not used here.
         ' When the call throws, the flag and the cursor are reset before the error goes on.
         Try
-            CommunicationFactory.RZX2.OpenObjectsGet(tmpTreeViewSetting, etProps, etNodes, etOOBJ, etFilter, itOpenObj)
+            CommunicationFactory.RZX2.OpenObjectsGet(lRc, etProps, etNodes, etOOBJ, etFilter, itOpenObj)
         Catch
             ocxOpenCtrl_Wait(False)
             Throw
