@@ -317,10 +317,10 @@ Partial Friend Class BExOpenCtrl
 
     Public Sub ClearTree()
         ' Tree 1, the search results, is not cleared here.
-        ocxTreeAr(2).ClearButHeader()
-        ocxTreeAr(0).ClearButHeader()
-        ocxTreeAr(3).ClearButHeader()
-        ocxTreeAr(4).ClearButHeader()
+        ocxTreeAr(BExOpenGlobals.gcTreeViewRoles).ClearButHeader()
+        ocxTreeAr(BExOpenGlobals.gcTreeViewHistory).ClearButHeader()
+        ocxTreeAr(BExOpenGlobals.gcTreeViewFavorites).ClearButHeader()
+        ocxTreeAr(BExOpenGlobals.gcTreeViewInfoAreas).ClearButHeader()
         dtaPROPERTIES.Clear()
     End Sub
 
@@ -842,7 +842,7 @@ Partial Friend Class BExOpenCtrl
             If iNode.IsFolder Then
                 ' In open mode folders are not selectable, except IC folders in tree 4. A
                 ' click on any other folder is undone.
-                If (iNode.Items.Item("ObjType").Text = "IC") And (pTreeView = 4) Then
+                If (iNode.Items.Item("ObjType").Text = "IC") And (pTreeView = BExOpenGlobals.gcTreeViewInfoAreas) Then
                     pSelectedNode = iNode
                 Else
                     iNode.Selected = False
@@ -910,7 +910,7 @@ Partial Friend Class BExOpenCtrl
         Dim params As New RSZW_IPAR_OOBJGET
 
         ' Starts query tree search
-        TreeView(2)
+        TreeView(BExOpenGlobals.gcTreeViewRoles)
         ' Roles are fetched once. Later clicks reuse the tree until Init or a deletion resets
         ' pRolesLoaded.
         If pRolesLoaded Then
@@ -939,9 +939,9 @@ Partial Friend Class BExOpenCtrl
                 Exit Sub
             End If
 
-            ocxTreeAr(2).ScreenUpdate = False
-            ocxTreeAr(2).ClearButHeader()
-            ShowFoundNodes(lPastedObjects, 2)
+            ocxTreeAr(BExOpenGlobals.gcTreeViewRoles).ScreenUpdate = False
+            ocxTreeAr(BExOpenGlobals.gcTreeViewRoles).ClearButHeader()
+            ShowFoundNodes(lPastedObjects, BExOpenGlobals.gcTreeViewRoles)
             pRolesLoaded = True
 
             interruptedByServer = False
@@ -1079,7 +1079,7 @@ Partial Friend Class BExOpenCtrl
 
         ' Children are loaded on demand only for roles (tree 2, view "04") and info areas
         ' (tree 4, view "06"). Other trees, and the AL and IC types, get no children this way.
-        If pTreeView <> 4 And pTreeView <> 2 Then
+        If pTreeView <> BExOpenGlobals.gcTreeViewInfoAreas And pTreeView <> BExOpenGlobals.gcTreeViewRoles Then
             Exit Sub
         End If
         If pObjectType = "AL" Or pObjectType = "IC" Then
@@ -1096,9 +1096,9 @@ Partial Friend Class BExOpenCtrl
         lparams = New RSZW_IPAR_OOBJGET
         params.Add(lparams)
 
-        If pTreeView = 2 Then
+        If pTreeView = BExOpenGlobals.gcTreeViewRoles Then
             lparams.OBJVIEW = "04"
-        ElseIf pTreeView = 4 Then
+        ElseIf pTreeView = BExOpenGlobals.gcTreeViewInfoAreas Then
             lparams.OBJVIEW = "06"
         End If
 
@@ -1159,7 +1159,7 @@ Partial Friend Class BExOpenCtrl
 
         ' Starts query tree search
 
-        TreeView(4)
+        TreeView(BExOpenGlobals.gcTreeViewInfoAreas)
 
         Dim lrc As Integer
 
@@ -1191,8 +1191,8 @@ Partial Friend Class BExOpenCtrl
                 Exit Sub
             End If
 
-            ocxTreeAr(4).ScreenUpdate = False
-            ocxTreeAr(4).ClearButHeader()
+            ocxTreeAr(BExOpenGlobals.gcTreeViewInfoAreas).ScreenUpdate = False
+            ocxTreeAr(BExOpenGlobals.gcTreeViewInfoAreas).ClearButHeader()
             ' Info areas are built by FillTree, which skips duplicate keys and tolerates bad
             ' icon ids. Roles, history and favorites go through ShowFoundNodes instead.
             FillTree(ResultTable, False)
@@ -1206,7 +1206,7 @@ Partial Friend Class BExOpenCtrl
     ' History
 
     Private Sub DisplayHistory(Optional ByRef eNothingfound As Boolean = False)
-        TreeView(0)
+        TreeView(BExOpenGlobals.gcTreeViewHistory)
         GetAndShowHistory(CType(Nothing, RSZW_TREENODESTable), eNothingfound)
     End Sub
 
@@ -1264,7 +1264,7 @@ Partial Friend Class BExOpenCtrl
                 ' An empty history still counts as loaded. The placeholder tree is reused
                 ' until the cache flag is reset.
                 If ResultTable.Count = 0 Then eNothingfound = True
-                ShowFoundNodes(ResultTable, 0)
+                ShowFoundNodes(ResultTable, BExOpenGlobals.gcTreeViewHistory)
                 RaiseEvent Wait(False)
                 interruptedByServer = False
                 pHistoryLoaded = True
@@ -1276,7 +1276,7 @@ Partial Friend Class BExOpenCtrl
     ' Favorites
 
     Private Sub DisplayFavorites()
-        TreeView(3)
+        TreeView(BExOpenGlobals.gcTreeViewFavorites)
         GetAndShowFavorites()
     End Sub
 
@@ -1316,7 +1316,7 @@ Partial Friend Class BExOpenCtrl
                 interruptedByServer = False
                 RaiseEvent Wait(False)
             Else
-                ShowFoundNodes(lPastedObjects, 3)
+                ShowFoundNodes(lPastedObjects, BExOpenGlobals.gcTreeViewFavorites)
                 interruptedByServer = False
                 RaiseEvent Wait(False)
                 pFavoritesLoaded = True
@@ -1397,7 +1397,7 @@ Partial Friend Class BExOpenCtrl
         ' The results always replace the contents of search tree 1; a nonzero code is shown
         ' first.
         If lRc <> 0 Then HandleSubRc(lRc, BExTextPool.R3Text("ID_OS30_ERR_INT", "OpenObjectsGet (Search) not successful"), True)
-        ShowFoundNodes(lNodeTable, 1)
+        ShowFoundNodes(lNodeTable, BExOpenGlobals.gcTreeViewSearch)
 
         interruptedByServer = False
         RaiseEvent Wait(False)
@@ -1438,7 +1438,7 @@ Partial Friend Class BExOpenCtrl
         End If
         ' TreeView(iView) has just set pTreeView, so this checks whether the results go to the
         ' search tree 1.
-        If pTreeView = 1 Then
+        If pTreeView = BExOpenGlobals.gcTreeViewSearch Then
             ocxButtonBar.ColorButton("N")
         End If
 
@@ -1505,11 +1505,11 @@ Partial Friend Class BExOpenCtrl
     '----------------------------------------------------------------
     Public Sub TreeView(ByVal iView As Short)
         ' Only one tree is visible at a time, and MenuSortClicked relies on that.
-        ocxTreeAr(1).Visible = False
-        ocxTreeAr(3).Visible = False
-        ocxTreeAr(0).Visible = False
-        ocxTreeAr(2).Visible = False
-        ocxTreeAr(4).Visible = False
+        ocxTreeAr(BExOpenGlobals.gcTreeViewSearch).Visible = False
+        ocxTreeAr(BExOpenGlobals.gcTreeViewFavorites).Visible = False
+        ocxTreeAr(BExOpenGlobals.gcTreeViewHistory).Visible = False
+        ocxTreeAr(BExOpenGlobals.gcTreeViewRoles).Visible = False
+        ocxTreeAr(BExOpenGlobals.gcTreeViewInfoAreas).Visible = False
 
         ' The properties grid is cleared only when the view actually changes. Reselecting the
         ' same view keeps its rows.
@@ -1538,7 +1538,7 @@ Partial Friend Class BExOpenCtrl
     '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
 
     Public Sub DeleteObject(ByRef eSuccessful As Boolean)
-        If pTreeView = 2 Or pTreeView = 3 Then
+        If pTreeView = BExOpenGlobals.gcTreeViewRoles Or pTreeView = BExOpenGlobals.gcTreeViewFavorites Then
             'delete from roles
             If pObjectType = "QU" _
                     Or pObjectType = "DP" _
@@ -1571,7 +1571,7 @@ Partial Friend Class BExOpenCtrl
             Else
                 DeleteObjectFromRoles(eSuccessful, True)
             End If
-        ElseIf (pTreeView = 4 Or pTreeView = 0) And (pObjectType = "QU" _
+        ElseIf (pTreeView = BExOpenGlobals.gcTreeViewInfoAreas Or pTreeView = BExOpenGlobals.gcTreeViewHistory) And (pObjectType = "QU" _
                     Or pObjectType = "DP" _
                     Or pObjectType = "VW" _
                     Or pObjectType = "HT" _
@@ -1585,11 +1585,11 @@ Partial Friend Class BExOpenCtrl
 
         ' After a deletion in favorites or roles, the cache flag is reset and the whole view
         ' is reloaded from the server.
-        If pTreeView = 3 Then
+        If pTreeView = BExOpenGlobals.gcTreeViewFavorites Then
             pFavoritesLoaded = False
             DisplayFavorites()
         End If
-        If pTreeView = 2 Then
+        If pTreeView = BExOpenGlobals.gcTreeViewRoles Then
             pRolesLoaded = False
             DisplayRoles()
         End If
@@ -1600,10 +1600,10 @@ Partial Friend Class BExOpenCtrl
         IsDeleteActive = False
         ' Roles and favorites allow deletion for every type. History and info areas allow it
         ' only for QU, DP, VW, HT and IL.
-        If pTreeView = 3 Or pTreeView = 2 Then
+        If pTreeView = BExOpenGlobals.gcTreeViewFavorites Or pTreeView = BExOpenGlobals.gcTreeViewRoles Then
             IsDeleteActive = True
         End If
-        If (pTreeView = 4 Or pTreeView = 0) And (pObjectType = "QU" _
+        If (pTreeView = BExOpenGlobals.gcTreeViewInfoAreas Or pTreeView = BExOpenGlobals.gcTreeViewHistory) And (pObjectType = "QU" _
                     Or pObjectType = "DP" _
                     Or pObjectType = "VW" _
                     Or pObjectType = "HT" _
@@ -1633,9 +1633,9 @@ Partial Friend Class BExOpenCtrl
         End If
 
         If iSafetyQuestion Then
-            If pTreeView = 3 Then
+            If pTreeView = BExOpenGlobals.gcTreeViewFavorites Then
                 result = MsgBox(BExTextPool.R3Text("ID_OS30_MSG_DELETE_FAVORITES_QUESTION", "Do you want to remove the marked object from your Favorites?"), MsgBoxStyle.YesNo, BExTextPool.R3Text("ID_OS30_MSG_DELETE_FAVORITES", "Remove Object from Favorites"))
-            ElseIf pTreeView = 2 Then
+            ElseIf pTreeView = BExOpenGlobals.gcTreeViewRoles Then
                 result = MsgBox(BExTextPool.R3Text("ID_OS30_MSG_DELETE_OBJECT_QUESTION", "Do you want to remove the marked object from your Roles?"), MsgBoxStyle.YesNo, BExTextPool.R3Text("ID_OS30_MSG_DELETE_OBJECT", "Remove Object from Roles"))
             End If
             ' In any view other than 3 or 2, result keeps its default value, which is not Yes,
@@ -1795,19 +1795,19 @@ Partial Friend Class BExOpenCtrl
         ' views are reset. Those views reload from the server the next time they are shown,
         ' and views not listed keep their cache.
         Select Case pTreeView
-            Case 4
+            Case BExOpenGlobals.gcTreeViewInfoAreas
                 pHistoryLoaded = False
                 pFavoritesLoaded = False
                 pRolesLoaded = False
-            Case 0
+            Case BExOpenGlobals.gcTreeViewHistory
                 pInfoAreasLoaded = False
                 pFavoritesLoaded = False
                 pRolesLoaded = False
-            Case 2
+            Case BExOpenGlobals.gcTreeViewRoles
                 pHistoryLoaded = False
                 pFavoritesLoaded = False
                 pInfoAreasLoaded = False
-            Case 3
+            Case BExOpenGlobals.gcTreeViewFavorites
                 pHistoryLoaded = False
                 pRolesLoaded = False
                 pInfoAreasLoaded = False

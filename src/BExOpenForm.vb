@@ -218,7 +218,7 @@ Partial Friend Class BExOpenForm
                 ElseIf NumSearchResult = 1 Then
                     finishOkClick()
                 Else
-                    ocxOpenCtrl.ShowFoundNodes(etNodes, 1)
+                    ocxOpenCtrl.ShowFoundNodes(etNodes, BExOpenGlobals.gcTreeViewSearch)
                     lblView.Text = R3Text("ID_OS30_CAP_SEARCH_RESULT", "Search Result")
                 End If
             Else
@@ -484,9 +484,9 @@ Partial Friend Class BExOpenForm
             End If
             TBB_DISPLAY.Enabled = pEnableDisplay
             TBB_CHANGE.Enabled = pEnableChange
-            ' In tree view setting "3" adding to favorites is always off. Otherwise it is on for
+            ' In the favorites view adding to favorites is always off. Otherwise it is on for
             ' every object type except MA, IC and AL.
-            If ocxOpenCtrl.TreeViewSetting = CShort(3).ToString Then
+            If ocxOpenCtrl.TreeViewSetting = CStr(BExOpenGlobals.gcTreeViewFavorites) Then
                 TBB_NEW_FAVORITE.Enabled = False
             Else
                 If (pObjectType <> "MA" And pObjectType <> "IC" And pObjectType <> "AL") Or pObjectType = "UR" Then
