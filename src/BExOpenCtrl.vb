@@ -520,7 +520,7 @@ Partial Friend Class BExOpenCtrl
 
         params = New RSZW_IPAR_OOBJGET
 
-        params.OBJVIEW = "05"
+        params.OBJVIEW = BExOpenGlobals.gcObjViewProps
         params.OBJTYPE = pObjectType
 
         ipar_table.Add(params)
@@ -921,7 +921,7 @@ Partial Friend Class BExOpenCtrl
             interruptedByServer = True
             params = New RSZW_IPAR_OOBJGET
             ipar_table.Add(params)
-            params.OBJVIEW = "04"
+            params.OBJVIEW = BExOpenGlobals.gcObjViewRoles
             params.OBJTYPE = pObjectType
             ' OPEN_MODE is "X" only when opening without the changeable-only restriction. Save
             ' mode and changeable-only both send an empty value.
@@ -1097,9 +1097,9 @@ Partial Friend Class BExOpenCtrl
         params.Add(lparams)
 
         If pTreeView = BExOpenGlobals.gcTreeViewRoles Then
-            lparams.OBJVIEW = "04"
+            lparams.OBJVIEW = BExOpenGlobals.gcObjViewRoles
         ElseIf pTreeView = BExOpenGlobals.gcTreeViewInfoAreas Then
-            lparams.OBJVIEW = "06"
+            lparams.OBJVIEW = BExOpenGlobals.gcObjViewInfoAreas
         End If
 
         ' iNodeKey must exist in the current tree, because its node supplies the parent type
@@ -1173,7 +1173,7 @@ Partial Friend Class BExOpenCtrl
 
             params = New RSZW_IPAR_OOBJGET
             ipar_table.Add(params)
-            params.OBJVIEW = "06"
+            params.OBJVIEW = BExOpenGlobals.gcObjViewInfoAreas
             params.OBJTYPE = pObjectType
             If pOpenMode And Not pShowChangeableOnly Then
                 params.OPEN_MODE = "X"
@@ -1229,7 +1229,7 @@ Partial Friend Class BExOpenCtrl
             interruptedByServer = True
 
             params = New RSZW_IPAR_OOBJGET
-            params.OBJVIEW = "01"
+            params.OBJVIEW = BExOpenGlobals.gcObjViewHistory
             params.OBJTYPE = pObjectType
             If pOpenMode And Not pShowChangeableOnly Then
                 params.OPEN_MODE = "X"
@@ -1299,7 +1299,7 @@ Partial Friend Class BExOpenCtrl
             interruptedByServer = True
 
             params = New RSZW_IPAR_OOBJGET
-            params.OBJVIEW = "02"
+            params.OBJVIEW = BExOpenGlobals.gcObjViewFavorites
             params.OBJTYPE = pObjectType
             If pOpenMode And Not pShowChangeableOnly Then
                 params.OPEN_MODE = "X"
@@ -1377,7 +1377,7 @@ Partial Friend Class BExOpenCtrl
         Application.DoEvents()
 
         params = New RSZW_IPAR_OOBJGET
-        params.OBJVIEW = "03"
+        params.OBJVIEW = BExOpenGlobals.gcObjViewSearch
         params.OBJTYPE = pObjectType
         params.SEARCH_STRING = iSearchParams.SearchString
         params.USERNAME = iSearchParams.Username
@@ -1903,7 +1903,7 @@ Partial Friend Class BExOpenCtrl
         interruptedByServer = True
 
         lparams = New RSZW_IPAR_OOBJGET
-        lparams.OBJVIEW = "02"
+        lparams.OBJVIEW = BExOpenGlobals.gcObjViewFavorites
         lparams.OBJTYPE = pObjectType
         lparams.OPEN_MODE = """"
         params.Add(lparams)
@@ -1942,7 +1942,7 @@ Partial Friend Class BExOpenCtrl
         Dim lrc As Integer
         Dim lparams As New RSZW_IPAR_OOBJGET
 
-        lparams.OBJVIEW = "04"
+        lparams.OBJVIEW = BExOpenGlobals.gcObjViewRoles
         lparams.OBJTYPE = pObjectType
         If pOpenMode And Not pShowChangeableOnly Then
             lparams.OPEN_MODE = "X"

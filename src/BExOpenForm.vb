@@ -284,7 +284,7 @@ Partial Friend Class BExOpenForm
         ocxOpenCtrl_Wait(True)
 
         IOOBJ = New RSZW_IPAR_OOBJGET
-        IOOBJ.OBJVIEW = "03"  'ist wirklich modify auf allen stufen?
+        IOOBJ.OBJVIEW = BExOpenGlobals.gcObjViewSearch  'ist wirklich modify auf allen stufen?
         IOOBJ.OBJTYPE = pObjectType
         ' The search string is the copy taken on the last Changed event of the search box, not a
         ' fresh read of its text.

@@ -152,7 +152,7 @@ Friend Class RolesTreeForm
 
         mCurrentPList = New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
 
-        mCurrentPList.OBJVIEW = "04"
+        mCurrentPList.OBJVIEW = BExOpenGlobals.gcObjViewRoles
         mCurrentPList.OBJTYPE = pObjectType
 
         ' The open flag is sent only when open mode is on and changeable-only is off.
