@@ -1351,7 +1351,7 @@ Partial Friend Class BExOpenCtrl
 
         ' OKCode 0 means the user confirmed the dialog. Any other value leaves cOkPressed
         ' False and runs no search.
-        If pSearchDlg.OKCode = 0 Then
+        If pSearchDlg.OKCode = BExLocalOpenSaveDialogConstants.cOkClicked Then
             DoSearch(pSearchDlg.SearchParams)
             cShowTechname = pSearchDlg.SearchParams.SearchByName
             cOkPressed = True
@@ -1551,7 +1551,7 @@ Partial Friend Class BExOpenCtrl
                 ' OKCode 1 cancels: nothing is deleted, the dialog is not closed here and the
                 ' view is not reloaded.
                 Select Case vf.OKCode
-                    Case 1
+                    Case BExLocalOpenSaveDialogConstants.cCancelClicked
                         Exit Sub
                     Case Else
                         ' For QU, DP, HT and IL the user chooses between removing the role
@@ -1919,7 +1919,7 @@ Partial Friend Class BExOpenCtrl
         ff.ShowDialog()
         Select Case ff.OKCode
             ' OKCode 1 cancels without contacting the server.
-            Case 1
+            Case BExLocalOpenSaveDialogConstants.cCancelClicked
                 ff.Close()
                 Exit Sub
             Case Else
@@ -1963,7 +1963,7 @@ Partial Friend Class BExOpenCtrl
         rf.Init(lRoleNodes)
         rf.ShowDialog()
         ' The roles view is reloaded the next time it is shown, so it holds the new entry.
-        If rf.OKCode = 0 AndAlso StoreSelectedNode(rf.SelectedNodeUID) Then pRolesLoaded = False
+        If rf.OKCode = BExLocalOpenSaveDialogConstants.cOkClicked AndAlso StoreSelectedNode(rf.SelectedNodeUID) Then pRolesLoaded = False
         rf.Close()
     End Sub
 

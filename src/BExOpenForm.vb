@@ -33,7 +33,7 @@ Partial Friend Class BExOpenForm
     ''' value 2 means nothing has been decided yet, and the Closing handler turns it into 1. So a
     ''' caller never sees 2 after the form has closed.
     ''' </summary>
-    Private pOKCode As Int16 = 2
+    Private pOKCode As Int16 = BExLocalOpenSaveDialogConstants.cOkInitial
     Private pObjectType As String
     Private pEnableChange As Boolean
     Private pEnableDisplay As Boolean
@@ -161,7 +161,7 @@ Partial Friend Class BExOpenForm
         pClickedButton = ""
         InitSelectedItem()
 
-        pOKCode = 1
+        pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
         Me.Hide()
         ' Lets the hide take effect on screen before control returns to the caller.
         Application.DoEvents()
@@ -259,7 +259,7 @@ Partial Friend Class BExOpenForm
 
         SaveInHistory()
 
-        pOKCode = 0
+        pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
         ocxOpenCtrl_Wait(False)
         Me.Hide()
         Application.DoEvents()
@@ -326,9 +326,9 @@ Partial Friend Class BExOpenForm
     ''' </summary>
     Private Sub BExOpenForm_Closing(ByVal eventSender As Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         ''message to the caller
-        If pOKCode = 2 Then
+        If pOKCode = BExLocalOpenSaveDialogConstants.cOkInitial Then
             'event was not fired by cmdOK_Click. No "good" click, or "bad" click followed correction.
-            pOKCode = 1
+            pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
         End If
     End Sub
 
@@ -715,7 +715,7 @@ Partial Friend Class BExOpenForm
     Private Sub NewClicked()
         finishOkClick()
         pClickedButton = "03"
-        pOKCode = 0
+        pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
     End Sub
 
 

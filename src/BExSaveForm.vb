@@ -123,7 +123,7 @@ Friend Class BExSaveForm
     '* ->default 
     '* ! pOKCode can only be set in cmdCancel_Click OR cmdSelect_Click
     '* Closing reasons in general should NOT effect pOKCode!!!!
-    Dim pOKCode As Short = 2
+    Dim pOKCode As Short = BExLocalOpenSaveDialogConstants.cOkInitial
 
     '* True, if new object is created
     '* False, if existing object overwritten
@@ -170,7 +170,7 @@ Friend Class BExSaveForm
 		pSavedObject.Node = ""
 		pSavedObject.Role = ""
 		pSavedObject.Overwritten = False
-		pOKCode = 1
+		pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
 		' Hidden rather than closed, so the caller can still read OKCode and SavedObject
 		' afterwards.
 		Me.Hide()
@@ -210,7 +210,7 @@ Friend Class BExSaveForm
 
             If (lResult) Then
                 '* Save successful
-                pOKCode = 0
+                pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
 
                 '* save description into history
                 ctlDescription.HistorySaveToHistory()
@@ -364,7 +364,7 @@ Friend Class BExSaveForm
 	Private Sub BExSaveForm_Load(ByVal iEventSender As System.Object, ByVal iEventArgs As System.EventArgs) Handles MyBase.Load
 		'Called at startup
 
-        pOKCode = 2
+        pOKCode = BExLocalOpenSaveDialogConstants.cOkInitial
 		
 		' Until Load runs pSavedObject is Nothing, which is why the tree click handler checks it.
 		' The first folder that init selected is therefore handed over again here.
@@ -384,7 +384,7 @@ Friend Class BExSaveForm
     ''' this routine passes them to the tree control and fields.
     ''' </summary>
     Public Sub init()
-		pOKCode = 2
+		pOKCode = BExLocalOpenSaveDialogConstants.cOkInitial
 		
 		InitToolbar()
 		
@@ -485,8 +485,8 @@ Friend Class BExSaveForm
 	Private Sub BExSaveForm_Closing(ByVal iEventSender As System.Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 		' Code 2 means neither Save nor Cancel set a code, so closing from the window frame counts
 		' as a cancel. Overwritten is not reset here, unlike cmdCancel_Click.
-		If pOKCode = 2 Then
-			pOKCode = 1
+		If pOKCode = BExLocalOpenSaveDialogConstants.cOkInitial Then
+			pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
 			'* clear pSavedObject
 			pSavedObject.text = ""
 			pSavedObject.TreeID = ""
@@ -631,7 +631,7 @@ Friend Class BExSaveForm
 			
             ' OKCode 1 from the folder-name dialog means cancel; no server call is made.
             ' The name dialog is disposed once its result is read.
-            If lFolderNameForm.OKCode() = 1 Then
+            If lFolderNameForm.OKCode() = BExLocalOpenSaveDialogConstants.cCancelClicked Then
                 '* cancel - do nothing - return to Save Dialog
                 lFolderNameForm.Dispose()
                 Exit Sub

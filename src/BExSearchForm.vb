@@ -127,7 +127,7 @@ Friend Class BExSearchForm
 		edtInfoCube.HistorySaveToHistory()
 		
 		' OKCode 0 means search and 1 means cancel. The caller reads it after the form has closed.
-		pOKCode = 0
+		pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
 		HideForm()
         System.Windows.Forms.Application.DoEvents()
     End Sub
@@ -142,7 +142,7 @@ Friend Class BExSearchForm
     End Sub
 
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
-        pOKCode = 1
+        pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
         HideForm()
         System.Windows.Forms.Application.DoEvents()
     End Sub

@@ -83,7 +83,7 @@ Friend Class FavoritesTreeForm
 	''' </summary>
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
 		' set the return code to cancel
-        pOKCode = 1
+        pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
 
 		' hide the dialog
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
@@ -98,7 +98,7 @@ Friend Class FavoritesTreeForm
 	
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
 		' set the return code to OK
-        pOKCode = 0
+        pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
 
 		' hide the dialog
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -147,7 +147,7 @@ Friend Class FavoritesTreeForm
 		Dim ReturnCode As Short = cFolderNameDialog.OKCode
         ' An OKCode of 1 from the name dialog means it was cancelled, so nothing is sent to the
         ' server.
-        If ReturnCode = 1 Then cFolderNameDialog.Dispose() : Exit Sub
+        If ReturnCode = BExLocalOpenSaveDialogConstants.cCancelClicked Then cFolderNameDialog.Dispose() : Exit Sub
 		
 		Dim FolderName As String = cFolderNameDialog.ctlFolderName.Text
 		cFolderNameDialog.Dispose()
@@ -271,7 +271,7 @@ Friend Class FavoritesTreeForm
 
         ' 2 means the dialog is open with no button pressed yet; the Closing handler maps it to
         ' cancel.
-        Me.pOKCode = 2
+        Me.pOKCode = BExLocalOpenSaveDialogConstants.cOkInitial
         Me.InitToolbar()
 
         ' Redraw is suspended for the bulk fill and turned back on at the end.
@@ -350,9 +350,9 @@ Friend Class FavoritesTreeForm
     'Catch the form closing event ...
     Private Sub FavoritesTreeForm_Closing(ByVal iEventSender As Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Closing with the window button leaves OKCode at 2, which is reported as cancel.
-        If Me.pOKCode = 2 Then
+        If Me.pOKCode = BExLocalOpenSaveDialogConstants.cOkInitial Then
             'Set OKCode to cancel
-            Me.pOKCode = 1
+            Me.pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
         End If
     End Sub
 

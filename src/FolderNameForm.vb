@@ -32,7 +32,7 @@ Friend Class FolderNameForm
 	End Property
 	
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
-		pOKCode = 1
+		pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
 		' Hiding rather than closing keeps the form and its fields readable after it is dismissed.
 		Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 		System.Windows.Forms.Application.DoEvents()
@@ -54,7 +54,7 @@ Friend Class FolderNameForm
 			' The form stays open so the user can correct the name, and OKCode is left unchanged.
 			Exit Sub
 		Else
-			pOKCode = 0
+			pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
 			Me.DialogResult = System.Windows.Forms.DialogResult.OK
 			System.Windows.Forms.Application.DoEvents()
 		End If
@@ -72,7 +72,7 @@ Friend Class FolderNameForm
 	
 	Private Sub FolderNameForm_Closing(ByVal eventSender As System.Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 		' The close box ends the dialog without OK, so it counts as Cancel.
-		If Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then pOKCode = 1
+		If Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
 		
 	End Sub
 End Class

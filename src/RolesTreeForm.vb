@@ -103,7 +103,7 @@ Friend Class RolesTreeForm
     ''' </summary>
     Private Sub cmdOK_Click(ByVal iEventSender As System.Object, ByVal iEventArgs As System.EventArgs) Handles cmdOK.Click
         Call Wait(False)
-        pOKCode = 0
+        pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
 
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         System.Windows.Forms.Application.DoEvents()
@@ -113,7 +113,7 @@ Friend Class RolesTreeForm
     ''' Cancel sets OKCode to 1 and also only hides the form.
     ''' </summary>
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
-        pOKCode = 1
+        pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
 
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         System.Windows.Forms.Application.DoEvents()
@@ -121,7 +121,7 @@ Friend Class RolesTreeForm
 
     Private Sub RolesTreeForm_Closing(ByVal iEventSender As Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' The close box ends the dialog without OK, so it counts as Cancel.
-        If Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then pOKCode = 1
+        If Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
 
     End Sub
 
