@@ -544,7 +544,7 @@ Partial Friend Class BExOpenForm
 
         cmdOK.Enabled = False
 
-        pClickedButton = "00"
+        pClickedButton = BExLocalOpenSaveDialogConstants.NoButtonPressed
         ' Object type AL gets no toolbar and no search box, so it can only be chosen from the
         ' tree.
         If pObjectType = "AL" Then
@@ -677,16 +677,16 @@ Partial Friend Class BExOpenForm
 
             ' Action codes: "01" display, "02" change, "03" new. "00" is set by init and "" by
             ' Cancel. Change and Display then take the normal OK path, including its search.
-            pClickedButton = "02"
+            pClickedButton = BExLocalOpenSaveDialogConstants.ButtonChangePressed
             cmdOK_Click(cmdOK, New System.EventArgs)
 
         ElseIf iEventArgs.Button Is TBB_DISPLAY Then
-            pClickedButton = "01"
+            pClickedButton = BExLocalOpenSaveDialogConstants.ButtonDisplayPressed
             cmdOK_Click(cmdOK, New System.EventArgs)
 
         ElseIf iEventArgs.Button Is TBB_NEW Then
 
-            pClickedButton = "03"
+            pClickedButton = BExLocalOpenSaveDialogConstants.ButtonCreatePressed
             NewClicked()
 
         ElseIf iEventArgs.Button Is TBB_DELETE Then
@@ -714,7 +714,7 @@ Partial Friend Class BExOpenForm
     ''' </summary>
     Private Sub NewClicked()
         finishOkClick()
-        pClickedButton = "03"
+        pClickedButton = BExLocalOpenSaveDialogConstants.ButtonCreatePressed
         pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
     End Sub
 

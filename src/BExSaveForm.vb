@@ -421,7 +421,7 @@ Friend Class BExSaveForm
 			ocxToolbar.Visible = False
 		End If
 		
-		pClickedButton = "00"
+		pClickedButton = BExLocalOpenSaveDialogConstants.NoButtonPressed
 		
         '* set Title
 		If pTitle = "" Then
